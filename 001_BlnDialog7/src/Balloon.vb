@@ -1302,7 +1302,7 @@ Public Class Balloon
     '''Balloon1.ShowNotificationBalloon
     ''</code></example>
     ''' </remarks>
-    Public Sub ShowQuickNotification(ByVal text As String, ByVal caption As String, ByVal icon As MessageBalloonIcon, ByVal x As Integer, ByVal y As Integer) _
+    Public Sub ShowQuickNotification(ByVal text As String, Optional ByVal caption As String = Nothing, Optional ByVal icon As MessageBalloonIcon = 0, Optional ByVal x As Integer = 0, Optional ByVal y As Integer = 0) _
         Implements IBalloonCOMIncoming.ShowQuickNotification
         Dim currentIconSize As IconSizeConst
         mNotiBalloon = Nothing
@@ -1450,7 +1450,7 @@ Public Class Balloon
     ' If intNoClicked = 7 Then MessageBox.Show("No clicked")
     ' </code></example>
     ' </remarks>
-    Public Function Message(ByVal text As String, ByVal caption As String, ByVal buttons As MessageBalloonButtons, ByVal icon As MessageBalloonIcon, ByVal defaultButton As MessageBalloonDefaultButton) As MessageBalloonResult _
+    Public Function Message(ByVal text As String, ByVal caption As String, Optional ByVal buttons As MessageBalloonButtons = Nothing, Optional ByVal icon As MessageBalloonIcon = Nothing, Optional ByVal defaultButton As MessageBalloonDefaultButton = Nothing) As MessageBalloonResult _
         Implements IBalloonCOMIncoming.Message
         Try
             If miVisibleBalloon > 0 Then Exit Function
@@ -1532,7 +1532,7 @@ Public Class Balloon
     'str = Balloon1.Input("Write something:","Balloon Title","Table") 'straigt 4 filled txt box.</code>
     ''' </example>
     '''</remarks>
-    Public Function Input(ByVal text As String, ByVal caption As String, ByVal defaultresponse As String) As String _
+    Public Function Input(ByVal text As String, ByVal caption As String, Optional ByVal defaultresponse As String = "") As String _
         Implements IBalloonCOMIncoming.Input
         Try
             If miVisibleBalloon > 0 Then Exit Function
@@ -1702,7 +1702,7 @@ Public Class Balloon
     '''Balloon1.TipBalloon(Me.txtFile.Text, 1, Chckbox True, 3000, 400)
     ''</example>
     ''' </remarks>
-    Public Sub TipBalloon(ByVal Tip As String, ByVal IDTip As Integer, ByVal Button As Boolean, ByVal ChkBoxText As String, ByVal TimeOut As Integer, ByVal TipWidth As Integer) _
+    Public Sub TipBalloon(ByVal Tip As String, ByVal IDTip As Integer, ByVal Button As Boolean, ByVal ChkBoxText As String, ByVal TimeOut As Integer, Optional ByVal TipWidth As Integer = -1) _
         Implements IBalloonCOMIncoming.TipBalloon
         Try
             If miVisibleBalloon > 0 Then Exit Sub

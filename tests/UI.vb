@@ -1,0 +1,95 @@
+Imports System.Collections.Generic
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Answers the forms that the code under test opens, as a user would: each step gets the next form
+''' that opens, in order, from a WinForms Timer that runs inside the program's own (modal) loops.
+''' After the time-out every open form is closed, so a broken job fails instead of hanging. Mono does
+''' not fire a Timer again while its Tick runs, so each step gets a new Timer before it runs.
+''' </summary>
+Friend Class UI
+    Implements IDisposable
+
+    Private mTimer As Timer
+    Private ReadOnly mSteps As New Queue(Of Action(Of Form))
+    Private ReadOnly mSeen As New HashSet(Of Form)
+    Private ReadOnly mDeadline As Date
+    Public Errors As New List(Of Exception)
+
+    Public Sub New(ByVal ParamArray steps() As Action(Of Form))
+        For Each f As Form In Application.OpenForms
+            mSeen.Add(f)
+        Next
+        For Each s As Action(Of Form) In steps
+            mSteps.Enqueue(s)
+        Next
+        mDeadline = Now.AddSeconds(20)
+        StartTimer()
+    End Sub
+
+    Private Sub StartTimer()
+        If mTimer IsNot Nothing Then mTimer.Dispose()
+        mTimer = New Timer With {.Interval = 50}
+        AddHandler mTimer.Tick, AddressOf Tick
+        mTimer.Start()
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        If Now > mDeadline Then
+            mTimer.Stop()
+            For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form))
+                f.Close()
+            Next
+            Errors.Add(New TimeoutException("a step was not reached; " & mSteps.Count & " left"))
+            Exit Sub
+        End If
+        If mSteps.Count = 0 Then Exit Sub
+        For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form))
+            If Not mSeen.Contains(f) AndAlso f.Visible Then
+                mSeen.Add(f)
+                Dim stepNow As Action(Of Form) = mSteps.Dequeue()
+                StartTimer()
+                Try
+                    stepNow(f)
+                Catch ex As Exception
+                    Errors.Add(ex)
+                    f.Close()
+                End Try
+                Exit Sub
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Fails the test with what went wrong inside a step, or with the steps never reached.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mTimer.Dispose()
+        If Errors.Count > 0 Then Throw New AggregateException(Errors)
+        Assert.Equal(0, mSteps.Count)
+    End Sub
+
+    ''' <summary>The text that a message box shows (Mono's MessageBoxForm keeps it in a field).</summary>
+    Public Shared Function MessageText(ByVal f As Form) As String
+        Dim fld As FieldInfo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return CStr(fld.GetValue(f))
+    End Function
+
+    ''' <summary>Clicks the button with this caption, looked for in the whole form.</summary>
+    Public Shared Sub Click(ByVal parent As Control, ByVal caption As String)
+        Find(Of Button)(parent, Function(b) b.Text.Replace("&", "") = caption).PerformClick()
+    End Sub
+
+    Public Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal test As Func(Of T, Boolean)) As T
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T AndAlso test(DirectCast(c, T)) Then Return DirectCast(c, T)
+            Dim inner As T = Find(Of T)(c, test)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    Public Shared Function Named(ByVal parent As Control, ByVal name As String) As Control
+        Return parent.Controls.Find(name, True)(0)
+    End Function
+End Class
