@@ -26,12 +26,15 @@ Friend Class UI
             mSteps.Enqueue(s)
         Next
         mDeadline = Now.AddSeconds(20)
+        AddHandler Application.ThreadException, AddressOf Failed
+        ' The pointer waits in the screen's corner, so that no window opens beneath it.
+        Xdo("mousemove 1279 1023")
         StartTimer()
     End Sub
 
     Private Sub StartTimer()
         If mTimer IsNot Nothing Then mTimer.Dispose()
-        mTimer = New Timer With {.Interval = 50}
+        mTimer = New Timer With {.Interval = 100}
         AddHandler mTimer.Tick, AddressOf Tick
         mTimer.Start()
     End Sub
@@ -62,12 +65,25 @@ Friend Class UI
         Next
     End Sub
 
+    ''' <summary>An exception in an event handler of the code under test.</summary>
+    Private Sub Failed(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Errors.Add(e.Exception)
+    End Sub
+
     ''' <summary>Fails the test with what went wrong inside a step, or with the steps never reached.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         mTimer.Dispose()
+        RemoveHandler Application.ThreadException, AddressOf Failed
         If Errors.Count > 0 Then Throw New AggregateException(Errors)
         Assert.Equal(0, mSteps.Count)
     End Sub
+
+    ''' <summary>The step that closes the trial information form, which shows while there is no licence.</summary>
+    Public Shared ReadOnly TrialForm As Action(Of Form) =
+        Sub(f)
+            Assert.Equal("frmTrialInfo", f.Name)
+            Click(f, "Ok")
+        End Sub
 
     ''' <summary>The text that a message box shows (Mono's MessageBoxForm keeps it in a field).</summary>
     Public Shared Function MessageText(ByVal f As Form) As String
@@ -78,6 +94,29 @@ Friend Class UI
     ''' <summary>Clicks the button with this caption, looked for in the whole form.</summary>
     Public Shared Sub Click(ByVal parent As Control, ByVal caption As String)
         Find(Of Button)(parent, Function(b) b.Text.Replace("&", "") = caption).PerformClick()
+    End Sub
+
+    ''' <summary>Moves the pointer onto the control and clicks it through the X server, as a mouse does.</summary>
+    Public Shared Sub Press(ByVal ctl As Control)
+        Dim p As Point = ctl.PointToScreen(New Point(ctl.Width \ 2, ctl.Height \ 2))
+        Xdo("mousemove " & p.X & " " & p.Y)
+        Xdo("click 1")
+    End Sub
+
+    ''' <summary>Presses the balloon button with this caption: a picture box that holds its caption as a label.</summary>
+    Public Shared Sub PressButton(ByVal balloon As Form, ByVal caption As String)
+        Press(Label(balloon, caption))
+    End Sub
+
+    Public Shared Function Label(ByVal parent As Control, ByVal caption As String) As Label
+        Return Find(Of Label)(parent, Function(l) l.Text.Replace("&", "") = caption)
+    End Function
+
+    ''' <summary>Keyboard and mouse through xdotool: "type" text, "key" names such as Return.</summary>
+    Public Shared Sub Xdo(ByVal args As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
     End Sub
 
     Public Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal test As Func(Of T, Boolean)) As T

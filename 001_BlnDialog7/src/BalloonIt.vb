@@ -856,7 +856,7 @@ Public Class BalloonIt
 
         For Each lftTmpWord In sText.Split(CChar(" "))
             lbl.Text = lftTmpWord
-            If lbl.Width > iMaxWidth Then
+            If lbl.PreferredWidth > iMaxWidth Then
 
                 lbl.Text = Nothing
                 sTmp_ = Nothing
@@ -864,7 +864,7 @@ Public Class BalloonIt
                 For luH_ = 1 To lftTmpWord.Length
                     achar = CType(Mid(lftTmpWord, luH_, 1), Char)
                     lbl.Text += achar
-                    If lbl.Width > iMaxWidth Then
+                    If lbl.PreferredWidth > iMaxWidth Then
 
                         sTmp += sTmp_ & " "
                         sTmp_ = CStr(achar)
@@ -896,7 +896,7 @@ Public Class BalloonIt
         lbl.Text = Nothing
         For Each lftTmpWord In sText.Split(CChar(" "))
 
-            sSep = CType(IIf(lbl.Width = 0, Nothing, " "), String)
+            sSep = CType(IIf(lbl.PreferredWidth = 0, Nothing, " "), String)
 
             lbl.Text += sSep & lftTmpWord
 
@@ -932,13 +932,13 @@ Public Class BalloonIt
 
         Select Case miBGroundStyle
 
-            Case Balloon.BGroundStyleConst.Real
+            Case Balloon.BackGroundStyleConst.UpLeftCorner
                 Me.BackgroundImage = pBalloon.BackgroundImage
 
-            Case Balloon.BGroundStyleConst.Stretch
+            Case Balloon.BackGroundStyleConst.Stretch
                 Me.BackgroundImage = New Bitmap(pBalloon.BackgroundImage, Me.Width, Me.Height)
 
-            Case Balloon.BGroundStyleConst.Transparent
+            Case Balloon.BackGroundStyleConst.IconSectorCorner
 
                 ' With small icons the top 16 pixel rows of the image are cut off; otherwise the
                 ' whole image is used. Drawing goes through pBalloon.mimageAttr.
@@ -960,7 +960,7 @@ Public Class BalloonIt
                 grp2.Dispose()
                 bmp2.Dispose()
 
-            Case Balloon.BGroundStyleConst.Tile
+            Case Balloon.BackGroundStyleConst.Tile
 
                 bmp = New Bitmap(Me.Width, Me.Height)
                 grp = Graphics.FromImage(bmp)
@@ -999,13 +999,13 @@ Public Class BalloonIt
     End Sub
 
     ''' <summary>
-    ''' Real and Transparent draw the image once at its own size over BackColor. Stretch and Tile
+    ''' UpLeftCorner and IconSectorCorner draw the image once at its own size over BackColor. Stretch and Tile
     ''' images are already form-sized and go through base painting.
     ''' </summary>
     Protected Overloads Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)
 
         If Not Me.BackgroundImage Is Nothing Then
-            If miBGroundStyle = Balloon.BGroundStyleConst.Real Or miBGroundStyle = Balloon.BGroundStyleConst.Transparent Then
+            If miBGroundStyle = Balloon.BackGroundStyleConst.UpLeftCorner Or miBGroundStyle = Balloon.BackGroundStyleConst.IconSectorCorner Then
                 pevent.Graphics.Clear(Me.BackColor)
                 pevent.Graphics.DrawImage(Me.BackgroundImage, 0, 0, Me.BackgroundImage.Width, Me.BackgroundImage.Height)
             Else

@@ -1136,7 +1136,7 @@ Friend Function GetWordWrapHeight(ByVal sText As String, ByVal iMaxWidth As Inte
   For iCont = 0 To sStrTmp.GetUpperBound(0)
     mlbl.Text = sStrTmp(iCont)
 
-    If mlbl.Width > iMaxWidth Then
+    If mlbl.PreferredWidth > iMaxWidth Then
       ' If a word it's larger than M!!!
       mlbl.Text = Nothing
       sWord = Nothing
@@ -1145,7 +1145,7 @@ Friend Function GetWordWrapHeight(ByVal sText As String, ByVal iMaxWidth As Inte
         oneChar = CType(Mid(sStrTmp(iCont), jCont, 1), Char)
         mlbl.Text &= CStr(oneChar)
 
-        If mlbl.Width > iMaxWidth Then
+        If mlbl.PreferredWidth > iMaxWidth Then
           ' sChars starts as Nothing, which VB concatenation treats as "".
           sChars = sChars & sWord & " "
           sWord = CStr(oneChar)
@@ -1177,10 +1177,10 @@ Friend Function GetWordWrapHeight(ByVal sText As String, ByVal iMaxWidth As Inte
   For iCont = 0 To sStrTmp.GetUpperBound(0)
     ' Second pass, greedy: words are added while the label fits. The word that overflows starts a
     ' new line, counted in iLin.
-    sWord = IIf(mlbl.Width = 0, Nothing, " ")
+    sWord = IIf(mlbl.PreferredWidth = 0, Nothing, " ")
     mlbl.Text &= sWord & sStrTmp(iCont)
 
-    If mlbl.Width > iMaxWidth Then
+    If mlbl.PreferredWidth > iMaxWidth Then
       mlbl.Text = sStrTmp(iCont)
       iLin = iLin + 1
     End If
@@ -1271,7 +1271,7 @@ End Sub
 Friend Sub MakeCloseEffect()
   ' Hide effect
   Select Case miShowEffect
-    Case Balloon.ShowEffectConst.FadeInOut
+    Case Balloon.ShowEffectsConst.FadeInOut
       EffectFadeOut()
   End Select
 End Sub
@@ -1341,10 +1341,10 @@ End Sub
 Friend Sub MakeOpenEffect_SW()
   ' Showing effect
   Select Case miShowEffect
-    Case Balloon.ShowEffectConst.FadeIn, Balloon.ShowEffectConst.FadeInOut
+    Case Balloon.ShowEffectsConst.FadeIn, Balloon.ShowEffectsConst.FadeInOut
       EffectFadeIn_SW()
 
-    Case Balloon.ShowEffectConst.Flashing
+    Case Balloon.ShowEffectsConst.Flashing
       EffectFlashing_SW()
 
   End Select
@@ -1353,7 +1353,7 @@ End Sub
 Friend Sub MakeCloseEffect_SW()
   ' Hide effect
   Select Case miShowEffect
-    Case Balloon.ShowEffectConst.FadeInOut
+    Case Balloon.ShowEffectsConst.FadeInOut
       EffectFadeOut_SW()
   End Select
 End Sub
@@ -1373,7 +1373,7 @@ Protected Overrides Sub OnPaintBackground(ByVal pevent As PaintEventArgs)
 
   ' Yes
   If miBGroundStyle = Balloon.BackgroundStyleConst.Tile _
-                  Or miBGroundStyle = Balloon.BackgroundStyleConst.Center Then
+                  Or miBGroundStyle = Balloon.BackgroundStyleConst.UpLeftCorner Then
     ' Erase the background for clean the image mirroring
     pevent.Graphics.Clear(Me.BackColor)
 
@@ -1436,13 +1436,13 @@ Private Sub frmBlnBase_Load(ByVal sender As Object, ByVal e As System.EventArgs)
     ' * Windwos 2000 or XP supports LAYERED windows
     Try
       Select Case miShowEffect
-        Case Balloon.ShowEffectConst.Default
+        Case Balloon.ShowEffectsConst.None
           ' No proccessing requiered
-        Case Balloon.ShowEffectConst.FadeIn, Balloon.ShowEffectConst.FadeInOut
+        Case Balloon.ShowEffectsConst.FadeIn, Balloon.ShowEffectsConst.FadeInOut
           ' Hidden first; EffectFadeIn then shows it starting from Opacity 0.
           Me.Visible = False
           EffectFadeIn()
-        Case Balloon.ShowEffectConst.Flashing
+        Case Balloon.ShowEffectsConst.Flashing
           EffectFlashing()
       End Select
     Catch
@@ -1457,7 +1457,7 @@ Private Sub frmBlnBase_Closed(ByVal sender As Object, ByVal e As System.EventArg
   If gbLayeresWin Then
     ' * Windwos 2000 or XP supports LAYERED windows
     Select Case miShowEffect
-      Case Balloon.ShowEffectConst.FadeInOut
+      Case Balloon.ShowEffectsConst.FadeInOut
         EffectFadeOut()
     End Select
   End If

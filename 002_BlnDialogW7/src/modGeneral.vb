@@ -20,10 +20,6 @@ Friend Module modGeneral
     Friend Const SND_SNOTIFICATION As String = "SystemNotification"
 
     'Para el PlaySound de la API de windows
-    Friend Declare Auto Function PlaySound Lib "winmm.dll" ( _
-           ByVal pszSound As String, _
-           ByVal hmod As Integer, _
-           ByVal fdwSound As Integer) As Boolean
 
     'Para modificar el zorder
     Friend Const SW_SHOWNOACTIVATE As Integer = 4    'No cambia focus
@@ -39,9 +35,6 @@ Friend Module modGeneral
     Friend Const SWP_NOMOVE As Integer = &H2
     Friend Const SWP_NOACTIVATE As Integer = &H10
 
-    Friend Declare Auto Function ShowWindow Lib "user32.dll" (ByVal hWnd As Integer, ByVal nCmdShow As Integer) As Integer
-    Friend Declare Auto Sub SetWindowPos Lib "user32.dll" ( _
-        ByVal hWnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer)
 
 #End Region
 
