@@ -109,6 +109,7 @@ Public Class BalloonTests
                          UI.Press(f.Controls.OfType(Of TextBox)().Single())
                          UI.Xdo("type x")
                          UI.Xdo("key Return")
+                         UI.Closes(f)
                      End Sub)
             bln.ShowFormBalloonDialog()
         End Using
@@ -117,7 +118,10 @@ Public Class BalloonTests
 
         ' An option closes the balloon as well, and is read back in OptionPressed.
         prepare(Balloon.TextBoxEnterActionConst.NewLine)
-        Using New UI(Sub(f) UI.Press(UI.Label(f, "Option two")))
+        Using New UI(Sub(f)
+                         UI.Press(UI.Label(f, "Option two"))
+                         UI.Closes(f)
+                     End Sub)
             bln.ShowFormBalloonDialog()
         End Using
         Assert.Equal(0, bln.FormBalloon.ButtonPressed)

@@ -50,7 +50,8 @@ Friend Class UI
         End If
         If mSteps.Count = 0 Then Exit Sub
         For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form))
-            If Not mSeen.Contains(f) AndAlso f.Visible Then
+            ' The Agent stand-in's character is a plain Form, not a window that a user answers.
+            If Not mSeen.Contains(f) AndAlso f.Visible AndAlso f.GetType() IsNot GetType(Form) Then
                 mSeen.Add(f)
                 Dim stepNow As Action(Of Form) = mSteps.Dequeue()
                 StartTimer()
@@ -67,7 +68,7 @@ Friend Class UI
 
     ''' <summary>An exception in an event handler of the code under test.</summary>
     Private Sub Failed(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
-        Errors.Add(e.Exception)
+        Errors.Add(New Exception(mSteps.Count & " steps left", e.Exception))
     End Sub
 
     ''' <summary>Fails the test with what went wrong inside a step, or with the steps never reached.</summary>
@@ -97,20 +98,45 @@ Friend Class UI
     End Sub
 
     ''' <summary>Moves the pointer onto the control and clicks it through the X server, as a mouse does.</summary>
-    Public Shared Sub Press(ByVal ctl As Control)
-        Dim p As Point = ctl.PointToScreen(New Point(ctl.Width \ 2, ctl.Height \ 2))
-        Xdo("mousemove " & p.X & " " & p.Y)
-        Xdo("click 1")
+    Public Shared Sub Press(ByVal ctl As Control, Optional ByVal x As Integer = -1)
+        Dim p As Point = ctl.PointToScreen(New Point(If(x < 0, ctl.Width \ 2, x), ctl.Height \ 2))
+        Xdo("mousemove " & p.X & " " & p.Y & " click 1")
     End Sub
 
-    ''' <summary>Presses the balloon button with this caption: a picture box that holds its caption as a label.</summary>
+    ''' <summary>
+    ''' Waits until the balloon has taken the click or key that closes it (it reads the pointer
+    ''' itself), then takes the pointer away: a balloon that opens beneath a still pointer hears of no
+    ''' MouseEnter under X, and its buttons' MouseLeave handlers expect one.
+    ''' </summary>
+    Public Shared Sub Closes(ByVal balloon As Form)
+        Dim until As Date = Now.AddSeconds(2)
+        Do While balloon.Visible AndAlso balloon.DialogResult = DialogResult.None AndAlso Now < until
+            Application.DoEvents()
+        Loop
+        Xdo("mousemove 1279 1023")
+    End Sub
+
+    ''' <summary>
+    ''' Presses the balloon button with this caption, a picture box that holds its caption as a label,
+    ''' beside the caption: under X the pointer that leaves a caption leaves its button in the same
+    ''' move, and the MouseLeave handlers expect to hear of the button first.
+    ''' </summary>
     Public Shared Sub PressButton(ByVal balloon As Form, ByVal caption As String)
-        Press(Label(balloon, caption))
+        Press(Label(balloon, caption).Parent, 3)
+        Closes(balloon)
     End Sub
 
     Public Shared Function Label(ByVal parent As Control, ByVal caption As String) As Label
         Return Find(Of Label)(parent, Function(l) l.Text.Replace("&", "") = caption)
     End Function
+
+    ''' <summary>Clicks into the text box, deletes what it holds and types the text.</summary>
+    Public Shared Sub TypeInto(ByVal box As TextBox, ByVal text As String)
+        Press(box)
+        Xdo("key ctrl+End")
+        Xdo("key --repeat " & box.TextLength + 1 & " BackSpace")
+        If text <> "" Then Xdo("type """ & text & """")
+    End Sub
 
     ''' <summary>Keyboard and mouse through xdotool: "type" text, "key" names such as Return.</summary>
     Public Shared Sub Xdo(ByVal args As String)

@@ -249,8 +249,8 @@ Public Interface IBalloonCOMIncoming
     ''' OnTipClose reports only an IDTip and whether the check box was checked. Distinct IDTip
     ''' values are what let a handler tell tips apart. Omitting TipWidth passes -1.
     ''' </summary>
-    Sub TipBalloon(ByVal Tip As String, ByVal IDTip As Integer, ByVal Button As Boolean, _
-    ByVal ChkBoxText As String, ByVal TimeOut As Integer, Optional ByVal TipWidth As Integer = -1)
+    Sub TipBalloon(ByVal Tip As String, Optional ByVal IDTip As Integer = 0, Optional ByVal Button As Boolean = False, _
+    Optional ByVal ChkBoxText As String = Nothing, Optional ByVal TimeOut As Integer = -1, Optional ByVal TipWidth As Integer = -1)
     Sub ResetProperties()
     Sub MoveBalloonToCharacter()
     Sub HideBalloonToMove()

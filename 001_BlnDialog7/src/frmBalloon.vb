@@ -926,7 +926,9 @@ Partial Friend Class frmBalloon
         Dim bMouseIn As Boolean
 
         ' MouseLeave also fires when the pointer moves from a button onto its own child label. The
-        ' screen-coordinate test keeps the hover in that case.
+        ' screen-coordinate test keeps the hover in that case. Under X a button can hear of the same
+        ' leave twice, the second time with no button under the mouse.
+        If miBtnOver = -1 Then Exit Sub
         bMouseIn = (MousePosition.X >= Left + mapctButton(miBtnOver).Left) And _
                    (MousePosition.X < Left + mapctButton(miBtnOver).Left + mapctButton(miBtnOver).Width) And _
                    (MousePosition.Y >= Top + mapctButton(miBtnOver).Top) And _

@@ -745,7 +745,9 @@ Friend Class frmFormBalloon
     Private Sub pctButtons_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
 
         ' MouseLeave also fires when the pointer moves from the picture box onto its own label.
-        ' Leave is ignored while the screen pointer is still inside the button's bounds.
+        ' Leave is ignored while the screen pointer is still inside the button's bounds. Under X a
+        ' button can hear of the same leave twice, the second time with no button under the mouse.
+        If miBtnOver = -1 Then Exit Sub
         If MousePosition.X >= (Me.Left + mapctButton(miBtnOver).Left) And MousePosition.X < (Me.Left + mapctButton(miBtnOver).Left + mapctButton(miBtnOver).Width) And MousePosition.Y >= (Me.Top + mapctButton(miBtnOver).Top) And MousePosition.Y < (Me.Top + mapctButton(miBtnOver).Top + mapctButton(miBtnOver).Height) Then Exit Sub
         SetButtonState(sender, Balloon.ButtonState.Flat)
         miBtnOver = -1

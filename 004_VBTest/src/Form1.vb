@@ -162,7 +162,7 @@ Public Class Form1
 				Balloon1.TipBalloon(msText, 0, True, "", 10000)
 			Case 2
 				Balloon1.SuggestImage = CType(PictureBox7.Image, Bitmap)
-				Balloon1.OffsetY = -23 'move the balloon near to the character, to see the custom image.
+				Balloon1.BalloonDistanceY = -23 'move the balloon near to the character, to see the custom image.
 				Balloon1.Suggest(3, 4000)
 				character.Play("Blink")
 				Balloon1.ResetProperties()
@@ -205,7 +205,7 @@ Public Class Form1
 	Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 		msText = "This is an example of a simple BalloonDialog with caption and icon."
 		msCaption = "BalloonDialog example"
-		Balloon1.Message(msText, msCaption, , MessageBalloonIcon.blnInformation)
+		Balloon1.Message(msText, msCaption, , MessageBalloonIcon.IcoInformation)
 	End Sub
 
 	Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
@@ -214,14 +214,14 @@ Public Class Form1
 		msText = "This is an example of a BalloonDialog with a returned value."
 		msCaption = "Do you like BalloonDialog?"
 
-		mnRtn = Balloon1.Message(msText, msCaption, MessageBalloonButtons.blnYESNOCANCEL, MessageBalloonIcon.blnQuestion)
+		mnRtn = Balloon1.Message(msText, msCaption, MessageBalloonButtons.YesNoCancel, MessageBalloonIcon.IcoQuestion)
 
 		Select Case mnRtn
-			Case MessageBalloonResult.blnYES
+			Case MessageBalloonResult.Yes
 				MsgBox("Thank you.")
-			Case MessageBalloonResult.blnNO
+			Case MessageBalloonResult.No
 				MsgBox("You pressed No.")
-			Case MessageBalloonResult.blnCANCEL
+			Case MessageBalloonResult.Cancel
 				MsgBox("You pressed Cancel.")
 		End Select
 	End Sub
@@ -236,13 +236,13 @@ Public Class Form1
 		' reads "Of course", but Message still returns blnOK for it.
 		Balloon1.ButtonsCaptions = "&Of course;&No way;&Abort;&Retry;&Ignore;&Yes;&No"
 
-		mnRtn = Balloon1.Message(msText, msCaption, MessageBalloonButtons.blnOKCANCEL, MessageBalloonIcon.blnInformation)
+		mnRtn = Balloon1.Message(msText, msCaption, MessageBalloonButtons.OKCancel, MessageBalloonIcon.IcoInformation)
 		Balloon1.ButtonsCaptions = "&Ok;&Cancel;&Abort;&Retry;&Ignore;&Yes;&No"
 
 		Select Case mnRtn
-			Case MessageBalloonResult.blnOK
+			Case MessageBalloonResult.OK
 				MsgBox("You pressed Of course.")
-			Case MessageBalloonResult.blnCANCEL
+			Case MessageBalloonResult.Cancel
 				MsgBox("You pressed No way.")
 		End Select
 
@@ -260,7 +260,7 @@ Public Class Form1
 		Balloon1.ButtonImage = CType(PictureBox1.Image, Bitmap)
 		Balloon1.DrawFocus = False
 
-		Balloon1.Message(msText, msCaption, MessageBalloonButtons.blnOKCANCEL, MessageBalloonIcon.blnInformation)
+		Balloon1.Message(msText, msCaption, MessageBalloonButtons.OKCancel, MessageBalloonIcon.IcoInformation)
 		' The colours, ButtonImage and DrawFocus set above are undone only by this call.
 		Balloon1.ResetProperties()
 	End Sub
@@ -289,7 +289,7 @@ Public Class Form1
 		With Balloon1.FormBalloon
 			.Buttons.Add("&Suggest")
 			.Buttons.Add("&Cancel")
-			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.blnInformation
+			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.IcoInformation
 			.Caption = "What can I do with BalloonDialog?"
 			.Text = "Please, select one of the following options."
 			.OptionButtons.Add("&Show a message in a balloon with common buttons.")
@@ -317,7 +317,7 @@ Public Class Form1
 		With Balloon1.FormBalloon
 			.Buttons.Add("&Ok")
 			.Buttons.Add("&Cancel")
-			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.blnNONE
+			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.None
 			.Caption = "Title of FormBalloon"
 			.Text = "This is the text of FormBalloon Text property. You can change the pictures of the OptionButton."
 			.OptionButtons.Add("Option &1, this is the option number one of OptionButtons.")
@@ -341,7 +341,7 @@ Public Class Form1
 		With Balloon1.FormBalloon
 			.Buttons.Add("&Ok")
 			.Buttons.Add("&Cancel")
-			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.blnCustom
+			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.IcoCustom
 			.Caption = "BalloonDialog."
 			.Text = "Please, select one of the following options."
 			.OptionButtons.Add("&Show a message in a balloon with common buttons.")
@@ -359,7 +359,7 @@ Public Class Form1
 
 	Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
 		With Balloon1.FormBalloon
-			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.blnNONE
+			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.None
 			.Caption = ""
 			.Text = "You can show only the options."
 			.OptionButtons.Add("&Show a message in a balloon with common buttons.")
@@ -379,7 +379,7 @@ Public Class Form1
 		TextBox1.SelectionLength = TextBox1.Text.Length
 		TextBox1.Focus()
 		msText = "This is a TipBalloon. Note that the application doesn't lose the focus and the user can continue working. Click inside to close it."
-		Balloon1.TipBalloon(msText, 1, MessageBalloonButtons.blnNODEFAULT)
+		Balloon1.TipBalloon(msText, 1, MessageBalloonButtons.OK)
 	End Sub
 
 	Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
@@ -413,32 +413,32 @@ Public Class Form1
 		msCaption = "OffsetX and OffsetY properties"
 		' The second Message uses the new offsets. Both are set back to 0 after it returns.
 		Balloon1.Message(msText, msCaption, 0)
-		Balloon1.OffsetX = 30
-		Balloon1.OffsetY = 30
+		Balloon1.BalloonDistanceX = 30
+		Balloon1.BalloonDistanceY = 30
 		msText = "The balloon is farther than before." + vbCrLf + "You can use positive values to move away it or negatives values to bring near it."
 		Balloon1.Message(msText, msCaption, 0)
 		'reset:
-		Balloon1.OffsetX = 0
-		Balloon1.OffsetY = 0
+		Balloon1.BalloonDistanceX = 0
+		Balloon1.BalloonDistanceY = 0
 	End Sub
 
 	Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
 		msText = "You can change the arrow style to MSAgent, Office or Windows XP. Now I have the Windows XP style."
-		Balloon1.ArrowStyle = BlnDialog7.Balloon.ArrowStyleConst.blnXP
-		Balloon1.TipBalloon(msText, 4, MessageBalloonButtons.blnNODEFAULT)
+		Balloon1.ArrowStyle = BlnDialog7.Balloon.ArrowStyleConst.MSWindowsXP
+		Balloon1.TipBalloon(msText, 4, MessageBalloonButtons.OK)
 	End Sub
 
 	Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button20.Click
 		msText = "You can set the sound to play when the balloon is shown, related with the system icons. You can play a custom sound too."
-		' Both sounds are set back to MBNoSnd at the end, whatever they were before.
-		Balloon1.IconExclamationSound = BlnDialog7.Balloon.IconSoundsConst.MBOK
-		Balloon1.IconInformationSound = BlnDialog7.Balloon.IconSoundsConst.MBOK
-		Balloon1.Message(msText, "System sounds", 0, MessageBalloonIcon.blnInformation)
+		' Both sounds are set back to None at the end, whatever they were before.
+		Balloon1.IconExclamationSound = BlnDialog7.Balloon.IconSoundsConst.SystemSound
+		Balloon1.IconInformationSound = BlnDialog7.Balloon.IconSoundsConst.SystemSound
+		Balloon1.Message(msText, "System sounds", 0, MessageBalloonIcon.IcoInformation)
 		msText = "This is the system sound for the Information icon."
-		Balloon1.Message(msText, "System sounds", 0, MessageBalloonIcon.blnExclamation)
+		Balloon1.Message(msText, "System sounds", 0, MessageBalloonIcon.IcoExclamation)
 		'reset:
-		Balloon1.IconExclamationSound = BlnDialog7.Balloon.IconSoundsConst.MBNoSnd
-		Balloon1.IconInformationSound = BlnDialog7.Balloon.IconSoundsConst.MBNoSnd
+		Balloon1.IconExclamationSound = BlnDialog7.Balloon.IconSoundsConst.None
+		Balloon1.IconInformationSound = BlnDialog7.Balloon.IconSoundsConst.None
 	End Sub
 
 	Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button21.Click
@@ -450,7 +450,7 @@ Public Class Form1
 		Dim pointArrowTo As Point = New Point(System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width - 60, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height)
 
 		Balloon1.BalloonWidth = 300
-		Balloon1.ShowQuickNotification(msText, msCaption, MessageBalloonIcon.blnInformation, pointArrowTo)
+		Balloon1.ShowQuickNotification(msText, msCaption, MessageBalloonIcon.IcoInformation, pointArrowTo)
 		' Set back to 200, not to a saved earlier value.
 		Balloon1.BalloonWidth = 200 'reset the width.
 	End Sub
@@ -462,10 +462,10 @@ Public Class Form1
 			.ArrowPoint = New Point(20, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height)
 			.Buttons.Add("&Suggest")
 			.Buttons.Add("&Cancel")
-			.Icon = MessageBalloonIcon.blnInformation
+			.Icon = MessageBalloonIcon.IcoInformation
 			' IconSize belongs to Balloon1, not to NotificationBalloon, so it applies to every
 			' balloon until it is set back below.
-			Balloon1.IconSize = Balloon.IconSizeConst.blnLargeIcons
+			Balloon1.IconSize = Balloon.IconSizeConst.Normal_32x32px
 			.CloseButton = True
 			.Caption = "NotificationBalloon"
 			.Text = "The NotificationBalloon is equal to the FormBalloon. So, you can add Buttons, OptionButtons, TextBox, etc. You can show a modal or modeless notification."
@@ -478,29 +478,29 @@ Public Class Form1
 			.SepLine = True
 		End With
 		Balloon1.ShowNotificationBalloon()
-		Balloon1.IconSize = Balloon.IconSizeConst.blnstandardicons
+		Balloon1.IconSize = Balloon.IconSizeConst.Normal_32x32px
 	End Sub
 
 	Private Sub Button23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click
 		msText = "You can use the effects in all the balloons and suggest. This is a NotificationBalloon."
 		msCaption = "FadeInOut effect"
 		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.FadeInOut
-		Balloon1.NotiOrientation = BlnDialog7.Balloon.NotiOrientationConst.BottomRightToLeft
+		Balloon1.NotiOrientation = BlnDialog7.Balloon.NotiOrientationConst.DownRight
 
 		' Left and Top are the form's screen position, so the arrow points just inside the form's
 		' top-left corner. NotiOrientation stays BottomRightToLeft after this handler; only
 		' ShowEffect is put back.
-		Balloon1.ShowQuickNotification(msText, msCaption, MessageBalloonIcon.blnNONE, New Point(Left + 5, Top + 21))
+		Balloon1.ShowQuickNotification(msText, msCaption, MessageBalloonIcon.None, New Point(Left + 5, Top + 21))
 
-		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.DefaultEffect 'reset the effect
+		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.None 'reset the effect
 	End Sub
 
 	Private Sub Button24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button24.Click
-		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.Slide
+		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.FadeIn
 
 		Balloon1.Suggest()
 
-		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.DefaultEffect 'reset the effect
+		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.None 'reset the effect
 	End Sub
 
 	Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button25.Click
@@ -511,10 +511,10 @@ Public Class Form1
 
 		msText = "This is an example of a BalloonDialog with background image."
 		msCaption = "Backgroud image UpLeftCorner style"
-		Balloon1.Message(msText, msCaption, MessageBalloonButtons.blnOKCANCEL, MessageBalloonIcon.blnInformation)
+		Balloon1.Message(msText, msCaption, MessageBalloonButtons.OKCancel, MessageBalloonIcon.IcoInformation)
 		'reset:
 		Balloon1.BackgroundImage = Nothing
-		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.DefaultEffect
+		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.None
 	End Sub
 
 	Private Sub Button26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button26.Click
@@ -525,8 +525,8 @@ Public Class Form1
 			.ArrowPoint = New Point(20, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height)
 			.Buttons.Add("&Suggest")
 			.Buttons.Add("&Cancel")
-			.Icon = MessageBalloonIcon.blnInformation
-			Balloon1.IconSize = Balloon.IconSizeConst.blnLargeIcons
+			.Icon = MessageBalloonIcon.IcoInformation
+			Balloon1.IconSize = Balloon.IconSizeConst.Normal_32x32px
 			.CloseButton = True
 			.Caption = "NotificationBalloon"
 			.Text = "This NotificationBalloon has a BackgroundImage with the Stretch style."
@@ -541,7 +541,7 @@ Public Class Form1
 		Balloon1.ShowNotificationBalloon()
 		'reset:
 		Balloon1.BackgroundImage = Nothing
-		Balloon1.IconSize = Balloon.IconSizeConst.blnstandardicons
+		Balloon1.IconSize = Balloon.IconSizeConst.Normal_32x32px
 	End Sub
 
 	Private Sub Button27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button27.Click
@@ -549,14 +549,14 @@ Public Class Form1
 		Balloon1.BackGroundStyle = Balloon.BackGroundStyleConst.Tile
 		msText = "This is an example of a BalloonDialog with background image and Tile style."
 		msCaption = "Backgroud image Tile style"
-		Balloon1.Message(msText, msCaption, MessageBalloonButtons.blnNODEFAULT, MessageBalloonIcon.blnInformation)
+		Balloon1.Message(msText, msCaption, MessageBalloonButtons.OK, MessageBalloonIcon.IcoInformation)
 		Balloon1.BackgroundImage = Nothing
 	End Sub
 
 	Private Sub Button28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button28.Click
 		msText = "This is a NotificationBalloon. The NotificationBalloon is for use without the character, so, you must so set the point of the arrow. It is very simple."
 		Balloon1.BackgroundImage = PictureBox11.Image
-		Balloon1.BackGroundStyle = Balloon.BackGroundStyleConst.Centered
+		Balloon1.BackGroundStyle = Balloon.BackGroundStyleConst.IconSectorCorner
 		Balloon1.ShowEffect = BlnDialog7.Balloon.ShowEffectsConst.FadeInOut
 
 		Balloon1.BalloonWidth = 300
@@ -566,8 +566,8 @@ Public Class Form1
 		Balloon1.ResetNotificationBalloon()
 		With Balloon1.NotificationBalloon
 			.ArrowPoint = New Point(System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width - 60, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height)
-			.Icon = MessageBalloonIcon.blnInformation
-			Balloon1.IconSize = Balloon.IconSizeConst.blnLargeIcons
+			.Icon = MessageBalloonIcon.IcoInformation
+			Balloon1.IconSize = Balloon.IconSizeConst.Normal_32x32px
 			.CloseButton = False
 			.Caption = "NotificationBalloon"
 			.Text = msText
@@ -585,7 +585,7 @@ Public Class Form1
 		msCaption = "Default button"
 		' Only the seventh caption changed, so the No button reads "Default". With blnYESNOCANCEL,
 		' blnSecond makes that button the default.
-		Balloon1.Message(msText, msCaption, MessageBalloonButtons.blnYESNOCANCEL, MessageBalloonIcon.blnExclamation, MessageBalloonDefaultButton.blnSecond)
+		Balloon1.Message(msText, msCaption, MessageBalloonButtons.YesNoCancel, MessageBalloonIcon.IcoExclamation, MessageBalloonDefaultButton.Button2)
 		'reset:
 		Balloon1.BackgroundImage = Nothing
 		Balloon1.ButtonsCaptions = "&Ok;Cancel;&Abort;&Retry;&Ignore;&Yes;&No"
@@ -596,7 +596,7 @@ Public Class Form1
 		Balloon1.Opacity = 0.8
 		msText = "This is an example of a simple BalloonDialog with the Opacity property in 0.8"
 		msCaption = "BalloonDialog Opacity"
-		Balloon1.Message(msText, msCaption, MessageBalloonButtons.blnYESNOCANCEL, MessageBalloonIcon.blnExclamation)
+		Balloon1.Message(msText, msCaption, MessageBalloonButtons.YesNoCancel, MessageBalloonIcon.IcoExclamation)
 		Balloon1.Opacity = 1
 	End Sub
 
@@ -617,10 +617,10 @@ Public Class Form1
 
 		frm = Balloon1.FormBalloon
 		With frm
-			.TextBoxEnterAction = Balloon.TextBoxEnterActionConst.DefaultEnter
+			.TextBoxEnterAction = Balloon.TextBoxEnterActionConst.NewLine
 			.Buttons.Add("&Ok")
 			.Buttons.Add("&Cancel")
-			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.blnInformation
+			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.IcoInformation
 			.Caption = "Enter Action"
 			.Text = "Type some text in the TextBox and press Enter."
 			.OptionButtons.Add("&Show a message in a balloon with common buttons.")
@@ -640,7 +640,7 @@ Public Class Form1
 			.TextBoxEnterAction = Balloon.TextBoxEnterActionConst.ClickFirstButton
 			.Buttons.Add("&Ok")
 			.Buttons.Add("&Cancel")
-			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.blnInformation
+			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.IcoInformation
 			.Caption = "Enter Action"
 			.Text = "Type some text in the TextBox and press Enter again."
 			.OptionButtons.Add("&Show a message in a balloon with common buttons.")
@@ -667,7 +667,7 @@ Public Class Form1
 			.ID = 1
 			.Buttons.Add("&Ok")
 			.Buttons.Add("&Cancel")
-			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.blnQuestion
+			.Icon = BlnDialog7.Balloon.MessageBalloonIcon.IcoQuestion
 			.Caption = "KeyPress event"
 			.Text = "Type some text in the TextBox."
 			.TextBox = True
@@ -701,7 +701,7 @@ Public Class Form1
 		Balloon1.BackgroundImage = PictureBox12.Image
 		Balloon1.BackGroundStyle = Balloon.BackGroundStyleConst.UpLeftCorner
 		Balloon1.BackColor = Color.White
-		Balloon1.NotiOrientation = Balloon.NotiOrientationConst.BottomRightToLeft
+		Balloon1.NotiOrientation = Balloon.NotiOrientationConst.DownRight
 		Balloon1.BalloonIt(New frmCustom3, 0, pt)
 		Balloon1.ResetProperties()
 	End Sub

@@ -57,7 +57,7 @@ Public Class frmSkins
 
         msText = "This is an example of a simple BalloonDialog with caption and icon."
         msCaption = "BalloonDialog example"
-        modCharacter.Bln.Message(msText, msCaption, 0, BlnDialog7.Balloon.MessageBalloonIcon.Exclamation)
+        modCharacter.Bln.Message(msText, msCaption, 0, BlnDialog7.Balloon.MessageBalloonIcon.IcoExclamation)
 
     End Sub
 
@@ -66,7 +66,7 @@ Public Class frmSkins
         'Un FormBalloon permite la agregación de controles y efectos a un lienzo o formulario. 
         Bln.FormBalloon.Buttons.Add("&Suggest")
         Bln.FormBalloon.Buttons.Add("&Cancel")
-        Bln.FormBalloon.Icon = BlnDialog7.Balloon.MessageBalloonIcon.Exclamation
+        Bln.FormBalloon.Icon = BlnDialog7.Balloon.MessageBalloonIcon.IcoExclamation
         Bln.FormBalloon.Caption = "What can I do with BalloonDialog?"
         Bln.FormBalloon.Text = "Please, select one of the following options."
         Bln.FormBalloon.OptionButtons.Add("&Show a message in a balloon with common buttons.")
