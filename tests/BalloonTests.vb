@@ -128,4 +128,89 @@ Public Class BalloonTests
         Assert.Equal(2, bln.FormBalloon.OptionPressed)
     End Sub
 
+    ''' <summary>Runs the window loop until the condition holds or the seconds pass.</summary>
+    Private Function Within(ByVal seconds As Double, ByVal condition As Func(Of Boolean)) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until condition() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return condition()
+    End Function
+
+    <Fact>
+    Public Sub TipAndSuggest_ReportTheirClickWithItsArgumentsButCloseSilentlyAfterTheirTimeOut()
+        Dim bln As Balloon = NewBalloon()
+        Dim tips As New List(Of String), suggests As New List(Of Integer), shown As Form = Nothing
+        AddHandler bln.OnTipClose, Sub(id, check) tips.Add(id & ":" & check)
+        AddHandler bln.OnSuggestClick, Sub(id) suggests.Add(id)
+        Using New UI(Sub(tip)
+                         UI.Press(tip.Controls.OfType(Of CheckBox)().Single())
+                         UI.PressButton(tip, "Ok")
+                     End Sub)
+            bln.TipBalloon("A tip", 7, True, "Check me", 0)
+            Within(5, Function() tips.Count = 1)
+        End Using
+        Using New UI(Sub(tip) shown = tip)
+            bln.TipBalloon("A tip that times out", 8, False, Nothing, 300)
+            Assert.True(Within(5, Function() shown IsNot Nothing AndAlso Not shown.Visible))
+        End Using
+        Using New UI(Sub(suggest) UI.Press(suggest))
+            bln.Suggest(4, 0)
+            Within(5, Function() suggests.Count = 1)
+        End Using
+        shown = Nothing
+        Using New UI(Sub(suggest) shown = suggest)
+            bln.Suggest(9, 300)
+            Assert.True(Within(5, Function() shown IsNot Nothing AndAlso Not shown.Visible))
+        End Using
+        Assert.Equal({"7:True"}, tips)
+        Assert.Equal({4}, suggests)
+    End Sub
+
+    <Fact>
+    Public Sub QuickNotification_PointsAtItsPointAndTurnsWhereItWouldLeaveTheScreen()
+        Dim bln As Balloon = NewBalloon()
+        Dim bounds As New List(Of Rectangle)
+        For Each pt As Point In {New Point(600, 500), New Point(10, 10)}
+            Dim shown As Form = Nothing
+            Using New UI(Sub(noti)
+                             shown = noti
+                             bounds.Add(noti.Bounds)
+                         End Sub)
+                bln.ShowQuickNotification("A quick notification", "Note", Balloon.MessageBalloonIcon.IcoInformation, pt)
+                Within(5, Function() shown IsNot Nothing)
+            End Using
+            bln.HideBalloon()
+        Next
+        ' Up-left of the point, the arrow tip is 32 px in from the right edge, at the bottom edge.
+        Assert.Equal(New Point(600, 500), New Point(bounds(0).Right - 32, bounds(0).Bottom))
+        ' Near the top-left corner it turns down-right: the tip is 32 px in from the left, at the top.
+        Assert.Equal(New Point(10, 10), New Point(bounds(1).Left + 32, bounds(1).Top))
+    End Sub
+
+    <Fact>
+    Public Sub NotificationBalloon_ReportsTheChosenOptionWithItsIdAndText()
+        Dim bln As Balloon = NewBalloon()
+        Dim options As New List(Of String)
+        AddHandler bln.OnNotiBlnOptButtonClick, Sub(id, index, text) options.Add(id & ":" & index & ":" & text)
+        With bln.NotificationBalloon
+            .ID = 5
+            .ArrowPoint = New Point(600, 500)
+            .Text = "Choose"
+            .OptionButtons.Add("&First")
+            .OptionButtons.Add("&Second")
+            .TextBox = True
+            .TextBoxText = "typed"
+        End With
+        Using New UI(Sub(noti)
+                         UI.Press(UI.Label(noti, "Second"))
+                         UI.Closes(noti)
+                     End Sub)
+            bln.ShowNotificationBalloonDialog()
+        End Using
+        Assert.Equal({"5:2:typed"}, options)
+        Assert.Equal(2, bln.NotificationBalloon.OptionPressed)
+    End Sub
+
 End Class

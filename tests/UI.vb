@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' <summary>
 ''' Answers the forms that the code under test opens, as a user would: each step gets the next form
 ''' that opens, in order, from a WinForms Timer that runs inside the program's own (modal) loops.
-''' After the time-out every open form is closed, so a broken job fails instead of hanging. Mono does
+''' After the time-out every form and loop is ended, so a broken job fails instead of hanging. Mono does
 ''' not fire a Timer again while its Tick runs, so each step gets a new Timer before it runs.
 ''' </summary>
 Friend Class UI
@@ -15,12 +15,14 @@ Friend Class UI
     Private mTimer As Timer
     Private ReadOnly mSteps As New Queue(Of Action(Of Form))
     Private ReadOnly mSeen As New HashSet(Of Form)
+    Private ReadOnly mBefore As New List(Of Form)
     Private ReadOnly mDeadline As Date
     Public Errors As New List(Of Exception)
 
     Public Sub New(ByVal ParamArray steps() As Action(Of Form))
         For Each f As Form In Application.OpenForms
             mSeen.Add(f)
+            mBefore.Add(f)
         Next
         For Each s As Action(Of Form) In steps
             mSteps.Enqueue(s)
@@ -42,10 +44,8 @@ Friend Class UI
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         If Now > mDeadline Then
             mTimer.Stop()
-            For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form))
-                f.Close()
-            Next
             Errors.Add(New TimeoutException("a step was not reached; " & mSteps.Count & " left"))
+            Application.Exit()
             Exit Sub
         End If
         If mSteps.Count = 0 Then Exit Sub
@@ -71,10 +71,14 @@ Friend Class UI
         Errors.Add(New Exception(mSteps.Count & " steps left", e.Exception))
     End Sub
 
-    ''' <summary>Fails the test with what went wrong inside a step, or with the steps never reached.</summary>
+    ''' <summary>Closes what the test left open, and fails it with what went wrong inside a step, or with the steps never reached.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         mTimer.Dispose()
         RemoveHandler Application.ThreadException, AddressOf Failed
+        ' Modeless balloons and characters left open would be disabled by the next test's dialogs.
+        For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form))
+            If Not mBefore.Contains(f) AndAlso Not f.Modal Then f.Close()
+        Next
         If Errors.Count > 0 Then Throw New AggregateException(Errors)
         Assert.Equal(0, mSteps.Count)
     End Sub

@@ -124,4 +124,278 @@ Public Class VBTestTests
         Assert.False(stopOnClose)
     End Sub
 
+    ''' <summary>Waits, answering nothing, until the balloon goes by itself.</summary>
+    Private Function Vanishes(ByVal balloon As Form, ByVal seconds As Integer) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do While balloon.Visible AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return Not balloon.Visible
+    End Function
+
+    <Fact>
+    Public Sub TipButtons_CloseOnClickAndAfterTheSpeechAndReportTheCheckBox()
+        Dim main As Form1 = Nothing, clickClosed, speechClosed As Boolean
+        RunDemo(Sub(f)
+                    main = CType(f, Form1)
+                    main.Button13.PerformClick()
+                End Sub,
+                Sub(tip)
+                    UI.Press(tip.Controls.OfType(Of Label)().First())
+                    clickClosed = Vanishes(tip, 2)
+                    main.Button15.PerformClick()
+                End Sub,
+                Sub(tip)
+                    UI.Press(tip.Controls.OfType(Of CheckBox)().Single())
+                    UI.PressButton(tip, "Ok")
+                    main.Button38.PerformClick()
+                End Sub,
+                Sub(tip)
+                    speechClosed = Vanishes(tip, 10)
+                    main.Close()
+                End Sub)
+        Assert.True(clickClosed)
+        ' OnTipClose reports tip 3 with its check box checked, so Form1 disables its button.
+        Assert.False(main.Button15.Enabled)
+        ' The character's RequestComplete, handed to Balloon1, closes the tip once it has spoken.
+        Assert.True(speechClosed)
+    End Sub
+
+    <Fact>
+    Public Sub SuggestButtons_ChainTipsAndSuggestsAndTakeTheirImages()
+        Dim main As Form1 = Nothing, sizes As New List(Of Size), names As New List(Of String)
+        Dim clickSuggest = Sub(s As Form)
+                               names.Add(s.Name)
+                               sizes.Add(s.Size)
+                               UI.Press(s, 5)
+                           End Sub
+        RunDemo(Sub(f)
+                    main = CType(f, Form1)
+                    main.Button16.PerformClick()
+                End Sub,
+                clickSuggest,
+                Sub(tip)
+                    ' Suggest 1 opened a tip with a button.
+                    names.Add(tip.Name)
+                    UI.PressButton(tip, "Ok")
+                    main.Button17.PerformClick()
+                End Sub,
+                clickSuggest,
+                clickSuggest,
+                Sub(tip)
+                    ' Suggest 3's click opened tip 5.
+                    names.Add(tip.Name)
+                    UI.Press(tip.Controls.OfType(Of Label)().First())
+                    Vanishes(tip, 2)
+                    main.Button19.PerformClick()
+                End Sub,
+                Sub(tip)
+                    UI.Press(tip.Controls.OfType(Of Label)().First())
+                End Sub,
+                Sub(s)
+                    ' Tip 4 opened a suggest with PictureBox8's image.
+                    sizes.Add(s.Size)
+                    main.Close()
+                End Sub)
+        Assert.Equal({"frmSuggest", "frmTipBalloon", "frmSuggest", "frmSuggest", "frmTipBalloon"}, names)
+        Assert.Equal({New Size(40, 40), New Size(39, 39), New Size(46, 28), New Size(114, 35)}, sizes)
+    End Sub
+
+    <Fact>
+    Public Sub NotificationButtons_PointTheirArrowAndReportTheirButtons()
+        Dim main As Form1 = Nothing, clicks As New List(Of String), quick, corner As Rectangle, effect As Balloon.ShowEffectsConst
+        Dim work As Rectangle = Screen.PrimaryScreen.WorkingArea
+        RunDemo(Sub(f)
+                    main = CType(f, Form1)
+                    AddHandler main.Balloon1.OnNotiBlnButtonClick, Sub(id, index, text) clicks.Add(index & ":" & text)
+                    main.Button21.PerformClick()
+                End Sub,
+                Sub(noti)
+                    quick = noti.Bounds
+                    ' Its close button; no other notification opens while one is shown.
+                    UI.Press(noti.Controls.OfType(Of PictureBox)().Single())
+                    Vanishes(noti, 2)
+                    main.Button22.PerformClick()
+                End Sub,
+                Sub(noti)
+                    ' The modeless notification with buttons, options, text box and close button.
+                    UI.PressButton(noti, "Suggest")
+                    main.Button23.PerformClick()
+                End Sub,
+                Sub(noti)
+                    corner = noti.Bounds
+                    effect = main.Balloon1.ShowEffect
+                    main.Close()
+                End Sub)
+        ' Up-left of its point, the quick notification's arrow tip is 32 px in from its right edge, at its bottom.
+        Assert.Equal(New Point(work.Width - 60, work.Height), New Point(quick.Right - 32, quick.Bottom))
+        Assert.Equal({"1:You can hide or show the close button."}, clicks)
+        ' Down-right of Form1's corner, the arrow tip is 32 px in from the left edge, at the top.
+        Assert.Equal(New Point(main.Left + 5, main.Top + 21), New Point(corner.Left + 32, corner.Top))
+        Assert.Equal(Balloon.ShowEffectsConst.None, effect)
+    End Sub
+
+    <Fact>
+    Public Sub BackgroundButtons_DrawTheImageInEachStyle()
+        Dim main As Form1 = Nothing, images As New List(Of Size), forms As New List(Of Size)
+        Dim keep = Sub(bln As Form)
+                       images.Add(bln.BackgroundImage.Size)
+                       forms.Add(bln.Size)
+                   End Sub
+        RunDemo(Sub(f)
+                    main = CType(f, Form1)
+                    main.Button25.PerformClick()
+                    main.Button27.PerformClick()
+                    main.Button26.PerformClick()
+                End Sub,
+                Sub(bln)
+                    keep(bln)
+                    UI.PressButton(bln, "Ok")
+                End Sub,
+                Sub(bln)
+                    keep(bln)
+                    UI.PressButton(bln, "Ok")
+                End Sub,
+                Sub(noti)
+                    keep(noti)
+                    UI.PressButton(noti, "Cancel")
+                    main.Button28.PerformClick()
+                End Sub,
+                Sub(noti)
+                    keep(noti)
+                    main.Close()
+                End Sub)
+        ' UpLeftCorner keeps the image, Tile and Stretch fill the balloon, the centred style keeps the image.
+        Assert.Equal(New Size(48, 42), images(0))
+        Assert.Equal(forms(1), images(1))
+        Assert.Equal(forms(2), images(2))
+        Assert.Equal(New Size(60, 72), images(3))
+    End Sub
+
+    <Fact>
+    Public Sub SkinsButton_LoadsABrowsedSkinIntoTheSharedBalloonUntilItCloses()
+        Dim main As Form1 = Nothing, skins As Form = Nothing, reports As New List(Of String)
+        Dim skinned, afterwards As Color
+        Dim skin As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Gray.bds")
+        RunDemo(Sub(f)
+                    main = CType(f, Form1)
+                    main.Button31.PerformClick()
+                    afterwards = main.Balloon1.BackColor
+                    main.Close()
+                End Sub,
+                Sub(f)
+                    skins = f
+                    CType(UI.Named(f, "btnExSkinPath"), System.Windows.Forms.Button).PerformClick()
+                    UI.Click(f, "Load Skin")
+                    UI.Click(f, "Example 1")
+                    f.Close()
+                End Sub,
+                Sub(dialog)
+                    ' The file dialog: the file is typed in and opened.
+                    dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = skin
+                    UI.Click(dialog, "Open")
+                End Sub,
+                Answer(reports),
+                Sub(bln)
+                    skinned = bln.BackColor
+                    UI.PressButton(bln, "Ok")
+                End Sub)
+        Assert.Equal({"The skin is loaded, please, try again the examples."}, reports)
+        Assert.Equal(Color.FromArgb(212, 212, 212).ToArgb(), skinned.ToArgb())
+        Assert.Equal(Color.FromArgb(255, 255, 225).ToArgb(), afterwards.ToArgb())
+    End Sub
+
+    <Fact>
+    Public Sub SpeakButton_MakesTheCharacterSpeakThroughTheBalloonUntilItCloses()
+        Dim main As Form1 = Nothing, speak As Form = Nothing, tipText As String = Nothing
+        Dim speed, speedAfter As Integer, spoken As Boolean
+        RunDemo(Sub(f)
+                    main = CType(f, Form1)
+                    main.Button32.PerformClick()
+                    speedAfter = main.Balloon1.CharSpeed
+                    main.Close()
+                End Sub,
+                Sub(f)
+                    speak = f
+                    UI.Named(f, "txtText").Text = "Good morning to you all."
+                    CType(UI.Named(f, "nudSpeed"), NumericUpDown).Value = 250
+                    UI.Click(f, "Speak")
+                End Sub,
+                Sub(tip)
+                    tipText = tip.Controls.OfType(Of Label)().First().Text
+                    speed = main.Balloon1.CharSpeed
+                    ' The tip closes once the character has said the five words.
+                    spoken = Vanishes(tip, 5)
+                    speak.Close()
+                End Sub)
+        Assert.Equal("Good morning to you all.", tipText)
+        Assert.Equal(250, speed)
+        Assert.True(spoken)
+        Assert.Equal(0, speedAfter)
+    End Sub
+
+    <Fact>
+    Public Sub CustomBalloonButtons_CloseOnTheirButtonsAndKeys()
+        Dim main As Form1 = Nothing, reports As New List(Of String), closed As New List(Of Boolean)
+        RunDemo(Sub(f)
+                    main = CType(f, Form1)
+                    main.Button35.PerformClick()
+                    main.Button36.PerformClick()
+                End Sub,
+                Sub(custom1)
+                    UI.Press(UI.Named(custom1, "BdButton1"), 3)
+                    closed.Add(Vanishes(custom1, 2))
+                End Sub,
+                Sub(custom2)
+                    UI.Press(UI.Named(custom2, "lblOptButton1"))
+                    ' The option's message box is answered by the next step, while this one waits.
+                    Dim until As Date = Now.AddSeconds(5)
+                    Do While reports.Count = 0 AndAlso Now < until
+                        Application.DoEvents()
+                    Loop
+                    UI.Press(UI.Named(custom2, "btnClose"))
+                    closed.Add(Vanishes(custom2, 2))
+                    main.Button37.PerformClick()
+                End Sub,
+                Answer(reports),
+                Sub(custom3)
+                    ' Alt+I is the Ignore button's mnemonic.
+                    UI.Press(UI.Named(custom3, "Label1"))
+                    UI.Xdo("key alt+i")
+                    closed.Add(Vanishes(custom3, 2))
+                    main.Close()
+                End Sub)
+        Assert.Equal({"You pressed the OptionButton."}, reports)
+        Assert.Equal({True, True, True}, closed)
+    End Sub
+
+    <Fact>
+    Public Sub DraggingTheCharacter_HidesTheBalloonAndBringsItBackBesideTheClampedCharacter()
+        Dim during As Point, after As Rectangle, left As Integer, screenWidth As Integer = Screen.PrimaryScreen.Bounds.Width
+        RunDemo(Sub(f)
+                    CType(f, Form1).Button7.PerformClick()
+                    f.Close()
+                End Sub,
+                Sub(bln)
+                    ' The character is dragged past the screen's right edge and dropped.
+                    UI.Xdo("mousemove " & character.Left + 64 & " " & character.Top + 64 & " mousedown 1 mousemove " & screenWidth - 40 & " " & character.Top + 64)
+                    Application.DoEvents()
+                    during = bln.Location
+                    UI.Xdo("mouseup 1")
+                    Dim until As Date = Now.AddSeconds(2)
+                    Do While bln.Left < 0 AndAlso Now < until
+                        Application.DoEvents()
+                    Loop
+                    left = character.Left
+                    after = bln.Bounds
+                    UI.PressButton(bln, "Ok")
+                End Sub)
+        Assert.True(during.X < 0 AndAlso during.Y < 0, "the balloon hides while the character moves")
+        Assert.Equal(screenWidth - character.Width, left)
+        ' Above the character, its arrow margin over the screen's right edge.
+        Assert.Equal(character.Top, after.Bottom)
+        Assert.Equal(screenWidth + 17, after.Right)
+    End Sub
+
 End Class

@@ -247,10 +247,10 @@ Public Interface IBalloonCOMIncoming
     Sub Suggest(ByVal IDSuggest As Integer, ByVal TimeOut As Integer)
     ''' <summary>
     ''' OnTipClose reports only an IDTip and whether the check box was checked. Distinct IDTip
-    ''' values are what let a handler tell tips apart. Omitting TipWidth passes -1.
+    ''' values are what let a handler tell tips apart. Omitting TipWidth passes 0, the balloon's width.
     ''' </summary>
     Sub TipBalloon(ByVal Tip As String, Optional ByVal IDTip As Integer = 0, Optional ByVal Button As Boolean = False, _
-    Optional ByVal ChkBoxText As String = Nothing, Optional ByVal TimeOut As Integer = -1, Optional ByVal TipWidth As Integer = -1)
+    Optional ByVal ChkBoxText As String = Nothing, Optional ByVal TimeOut As Integer = -1, Optional ByVal TipWidth As Integer = 0)
     Sub ResetProperties()
     Sub MoveBalloonToCharacter()
     Sub HideBalloonToMove()

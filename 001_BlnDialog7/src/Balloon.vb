@@ -1702,7 +1702,7 @@ Public Class Balloon
     '''Balloon1.TipBalloon(Me.txtFile.Text, 1, Chckbox True, 3000, 400)
     ''</example>
     ''' </remarks>
-    Public Sub TipBalloon(ByVal Tip As String, Optional ByVal IDTip As Integer = 0, Optional ByVal Button As Boolean = False, Optional ByVal ChkBoxText As String = Nothing, Optional ByVal TimeOut As Integer = -1, Optional ByVal TipWidth As Integer = -1) _
+    Public Sub TipBalloon(ByVal Tip As String, Optional ByVal IDTip As Integer = 0, Optional ByVal Button As Boolean = False, Optional ByVal ChkBoxText As String = Nothing, Optional ByVal TimeOut As Integer = -1, Optional ByVal TipWidth As Integer = 0) _
         Implements IBalloonCOMIncoming.TipBalloon
         Try
             If miVisibleBalloon > 0 Then Exit Sub

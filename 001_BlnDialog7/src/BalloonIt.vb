@@ -119,7 +119,7 @@ Public Class BalloonIt
             ' A pitch or speed of 0 leaves out its tag.
             lsPit = CType(IIf(Pitch = 0, Nothing, "\Pit=" & Pitch & "\"), String)
             lsSpd = CType(IIf(Speed = 0, Nothing, "\Spd=" & Speed & "\"), String)
-            pBalloon.moCharacterObj.Speak(lsPit & lsSpd & "\Map=""""" & TxtToSpeak & """""=""""\")
+            pBalloon.moCharacterObj.Speak(lsPit & lsSpd & "\Map=""" & TxtToSpeak & """=""""\")
         Catch
         End Try
 

@@ -175,7 +175,7 @@ Friend Sub SpeakText(ByVal BlnText As String, ByVal TxtToSpeak As String, Option
 
     ' The doubled quotes produce \Map="text"=""\, with the text in the first quoted part and an
     ' empty second part.
-    TxtToSpeak = TxtPitch & TxtSpeed & "\Map=""""" & TxtToSpeak & """""=""""\"
+    TxtToSpeak = TxtPitch & TxtSpeed & "\Map=""" & TxtToSpeak & """=""""\"
 
     ' If Speak throws, the Catch below ignores it and TextToSpeak keeps its value. With
     ' WithRequest, the returned request object is kept in moRequestSpeak.

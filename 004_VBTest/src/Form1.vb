@@ -54,7 +54,7 @@ Public Class Form1
 	''' <summary>
 	''' Hides the balloon while the character moves. DragComplete puts it back beside the character.
 	''' </summary>
-	Private Sub AgentCtl_DragStart(ByVal CharacterID As String, ByVal Button As Short, ByVal Shift As Short, ByVal x As Short, ByVal y As Short)
+	Private Sub AgentCtl_DragStart(ByVal CharacterID As String, ByVal Button As Short, ByVal Shift As Short, ByVal x As Short, ByVal y As Short) Handles AgentCtl.DragStart
 		Balloon1.HideBalloonToMove()
 	End Sub
 

@@ -1,3 +1,5 @@
+Imports System.Text.RegularExpressions
+
 ''' <summary>
 ''' Stand-in for the Microsoft Agent control (the AgentObjects library), a host program that cannot
 ''' be had here. A character is a small borderless window that draws a blank placeholder: Show shows
@@ -16,11 +18,12 @@ Public Class IAgentCtlEx
     Public ReadOnly Property Characters As New IAgentCtlCharacters(Me)
 
     Friend Sub RaiseDrag(ByVal started As Boolean, ByVal id As String, ByVal e As MouseEventArgs)
-        Dim shift As Short = CShort(Control.ModifierKeys) >> 16
+        Dim shift As Short = CShort(CInt(Control.ModifierKeys) >> 16)
+        Dim button As Short = CShort(CInt(e.Button) >> 20)
         If started Then
-            RaiseEvent DragStart(id, CShort(e.Button) >> 20, shift, CShort(e.X), CShort(e.Y))
+            RaiseEvent DragStart(id, button, shift, CShort(e.X), CShort(e.Y))
         Else
-            RaiseEvent DragComplete(id, CShort(e.Button) >> 20, shift, CShort(e.X), CShort(e.Y))
+            RaiseEvent DragComplete(id, button, shift, CShort(e.X), CShort(e.Y))
         End If
     End Sub
 
@@ -154,9 +157,11 @@ Public Class IAgentCtlCharacterEx
         Dim request As New IAgentCtlRequest
         Dim spoken As String = CStr(Text)
         Dim speed As Integer = DEFAULT_SPEED
-        Dim tag As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(spoken, "\\Spd=(\d+)\\")
+        Dim tag As Match = Regex.Match(spoken, "\\Spd=(\d+)\\")
         If tag.Success AndAlso CInt(tag.Groups(1).Value) > 0 Then speed = CInt(tag.Groups(1).Value)
-        spoken = Text.RegularExpressions.Regex.Replace(spoken, "\\[A-Za-z]+(=[^\\]*)?\\", " ")
+        ' \Map="spoken"="shown"\ says the first text; the other tags say nothing.
+        spoken = Regex.Replace(spoken, "\\Map=""((?:[^""]|"""")*)""=""(?:[^""]|"""")*""\\", "$1")
+        spoken = Regex.Replace(spoken, "\\[A-Za-z]+(=[^\\]*)?\\", " ")
         Dim words As Integer = spoken.Split(New Char() {" "c, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries).Length
         Dim done As New Timer With {.Interval = Math.Max(1, words * 60000 \ speed)}
         AddHandler done.Tick, Sub()
@@ -166,6 +171,14 @@ Public Class IAgentCtlCharacterEx
         done.Start()
         Return request
     End Function
+
+    ''' <summary>
+    ''' The character belongs to the Agent server, another program, so no dialog of this one disables
+    ''' it: the user can drag it while a modal balloon is open.
+    ''' </summary>
+    Private Sub mWindow_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mWindow.EnabledChanged
+        mWindow.Enabled = True
+    End Sub
 
     Private Sub mWindow_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles mWindow.MouseDown
         mGrip = e.Location
