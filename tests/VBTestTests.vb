@@ -165,9 +165,12 @@ Public Class VBTestTests
     <Fact>
     Public Sub SuggestButtons_ChainTipsAndSuggestsAndTakeTheirImages()
         Dim main As Form1 = Nothing, sizes As New List(Of Size), names As New List(Of String)
+        Dim shaped As New List(Of Boolean)
         Dim clickSuggest = Sub(s As Form)
                                names.Add(s.Name)
                                sizes.Add(s.Size)
+                               ' The window takes its shape from the image: its key-coloured frame is left out.
+                               shaped.Add(Not s.Region.IsVisible(1, 1) AndAlso s.Region.IsVisible(s.Width \ 2, s.Height \ 2))
                                UI.Press(s, 5)
                            End Sub
         RunDemo(Sub(f)
@@ -200,6 +203,7 @@ Public Class VBTestTests
                 End Sub)
         Assert.Equal({"frmSuggest", "frmTipBalloon", "frmSuggest", "frmSuggest", "frmTipBalloon"}, names)
         Assert.Equal({New Size(40, 40), New Size(39, 39), New Size(46, 28), New Size(114, 35)}, sizes)
+        Assert.Equal({True, True, True}, shaped)
     End Sub
 
     <Fact>
