@@ -1,5 +1,5 @@
 Partial Class frmFormBalloon
-    Inherits BlnDialog7.frmBlnBase
+    Inherits frmBlnBase
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -5,7 +5,7 @@ Imports System.Drawing.Drawing2D
 
 
 Friend Class frmNotiBalloon
-    Inherits BlnDialog7.frmBlnBase
+    Inherits frmBlnBase
 
 #Region "Event Procedures"
 

@@ -74,13 +74,13 @@ Friend Class frmSuggest
         SetWindowPos(Me.Handle.ToInt32, HWND_TOPMOST, 0, 0, 0, 0, 19)
 
         Select Case pBalloon.ShowEffect
-            Case BlnDialog7.Balloon.ShowEffectsConst.FadeIn, _
-                 BlnDialog7.Balloon.ShowEffectsConst.FadeInOut
+            Case Balloon.ShowEffectsConst.FadeIn, _
+                 Balloon.ShowEffectsConst.FadeInOut
                 ' Fade-in ends at full opacity, not at pBalloon.Opacity.
                 EffectFadeIn_SW()
-            Case BlnDialog7.Balloon.ShowEffectsConst.Flashing
+            Case Balloon.ShowEffectsConst.Flashing
                 EffectFlashing_SW()
-            Case BlnDialog7.Balloon.ShowEffectsConst.None
+            Case Balloon.ShowEffectsConst.None
                 Me.Opacity = pBalloon.Opacity
         End Select
 
@@ -322,7 +322,7 @@ Friend Class frmSuggest
         ' Any mouse button counts as a click; the owner gets miIDSuggest to tell which suggestion
         ' was chosen.
         Select Case pBalloon.ShowEffect
-            Case BlnDialog7.Balloon.ShowEffectsConst.FadeInOut
+            Case Balloon.ShowEffectsConst.FadeInOut
                 EffectFadeOut_SW()
         End Select
 
@@ -339,11 +339,11 @@ Friend Class frmSuggest
     Private Sub tmrTOut_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrTOut.Tick
 
         Select Case pBalloon.ShowEffect
-            Case BlnDialog7.Balloon.ShowEffectsConst.FadeInOut
+            Case Balloon.ShowEffectsConst.FadeInOut
                 EffectFadeOut_SW()
         End Select
 
-        pBalloon.miVisibleBalloon = BlnDialog7.Balloon.VisibleBalloonConst.NoneVisible
+        pBalloon.miVisibleBalloon = Balloon.VisibleBalloonConst.NoneVisible
         Me.Close()
 
     End Sub

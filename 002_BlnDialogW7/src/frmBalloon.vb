@@ -552,8 +552,8 @@ Partial Friend Class frmBalloon
 
             sText = pBalloon.ButtonsCaptions
 
-            If Left(sText, 1) <> ";" Then sText = ";" & sText
-            If Right(sText, 1) <> ";" Then sText = sText & ";"
+            If Strings.Left(sText, 1) <> ";" Then sText = ";" & sText
+            If Strings.Right(sText, 1) <> ";" Then sText = sText & ";"
 
             For i = 1 To NumBoton
                 ipos1 = InStr(ipos1 + 1, sText, ";")
