@@ -251,6 +251,9 @@ Private Sub pctButtons_MouseLeave(ByVal eventSender As System.Object, ByVal even
     ' True while the cursor is still inside the hovered button's screen rectangle, as when it
     ' moves from the picture box onto its own label, which raises MouseLeave. Hover is cleared
     ' only once the cursor is really outside.
+    ' Under X a button can hear of the same leave twice, the second time with no button under the
+    ' mouse.
+    If miBtnOver = -1 Then Exit Sub
     bOutMouse = (Control.MousePosition.X >= Me.Left + mapctButton(miBtnOver).Left) And (Control.MousePosition.X < ((Me.Left + mapctButton(miBtnOver).Left) + mapctButton(miBtnOver).Width)) And _
                 (Control.MousePosition.Y >= Me.Top + mapctButton(miBtnOver).Top) And (Control.MousePosition.Y < ((Me.Top + mapctButton(miBtnOver).Top) + mapctButton(miBtnOver).Height))
 

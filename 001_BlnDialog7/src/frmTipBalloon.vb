@@ -503,6 +503,9 @@ Friend Class frmTipBalloon
         ' MouseLeave also fires when the cursor moves from the picture box onto its own caption
         ' label, so this screen-coordinate bounds test keeps the hover state while the cursor is
         ' still inside the button.
+        ' Under X a button can hear of the same leave twice, the second time with no button under
+        ' the mouse.
+        If miBtnOver = -1 Then Exit Sub
         If Control.MousePosition.X >= Me.Left + mapctButton.Item(miBtnOver).Left And _
             Control.MousePosition.X < Me.Left + mapctButton.Item(miBtnOver).Left + _
             mapctButton.Item(miBtnOver).Width And _

@@ -907,7 +907,9 @@ Partial Friend Class frmBalloon
 
         ' Leaving the picture box for its own label also raises MouseLeave. The hover state is
         ' dropped only when the cursor is outside the hovered button's bounds, measured from the
-        ' form position.
+        ' form position. Under X a button can hear of the same leave twice, the second time with no
+        ' button under the mouse.
+        If miBtnOver = -1 Then Exit Sub
         If Not (MousePosition.X >= Me.Left + mapctButton(miBtnOver).Left And _
                 MousePosition.X < Me.Left + mapctButton(miBtnOver).Left + mapctButton(miBtnOver).Width And _
                 MousePosition.Y >= Me.Top + mapctButton(miBtnOver).Top And _
