@@ -128,16 +128,6 @@ Public Class BalloonTests
         Assert.Equal(2, bln.FormBalloon.OptionPressed)
     End Sub
 
-    ''' <summary>Runs the window loop until the condition holds or the seconds pass.</summary>
-    Private Function Within(ByVal seconds As Double, ByVal condition As Func(Of Boolean)) As Boolean
-        Dim until As Date = Now.AddSeconds(seconds)
-        Do Until condition() OrElse Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Return condition()
-    End Function
-
     <Fact>
     Public Sub TipAndSuggest_ReportTheirClickWithItsArgumentsButCloseSilentlyAfterTheirTimeOut()
         Dim bln As Balloon = NewBalloon()
@@ -149,20 +139,20 @@ Public Class BalloonTests
                          UI.PressButton(tip, "Ok")
                      End Sub)
             bln.TipBalloon("A tip", 7, True, "Check me", 0)
-            Within(5, Function() tips.Count = 1)
+            UI.Within(5, Function() tips.Count = 1)
         End Using
         Using New UI(Sub(tip) shown = tip)
             bln.TipBalloon("A tip that times out", 8, False, Nothing, 300)
-            Assert.True(Within(5, Function() shown IsNot Nothing AndAlso Not shown.Visible))
+            Assert.True(UI.Within(5, Function() shown IsNot Nothing AndAlso Not shown.Visible))
         End Using
         Using New UI(Sub(suggest) UI.Press(suggest))
             bln.Suggest(4, 0)
-            Within(5, Function() suggests.Count = 1)
+            UI.Within(5, Function() suggests.Count = 1)
         End Using
         shown = Nothing
         Using New UI(Sub(suggest) shown = suggest)
             bln.Suggest(9, 300)
-            Assert.True(Within(5, Function() shown IsNot Nothing AndAlso Not shown.Visible))
+            Assert.True(UI.Within(5, Function() shown IsNot Nothing AndAlso Not shown.Visible))
         End Using
         Assert.Equal({"7:True"}, tips)
         Assert.Equal({4}, suggests)
@@ -179,7 +169,7 @@ Public Class BalloonTests
                              bounds.Add(noti.Bounds)
                          End Sub)
                 bln.ShowQuickNotification("A quick notification", "Note", Balloon.MessageBalloonIcon.IcoInformation, pt)
-                Within(5, Function() shown IsNot Nothing)
+                UI.Within(5, Function() shown IsNot Nothing)
             End Using
             bln.HideBalloon()
         Next

@@ -10,14 +10,6 @@ Public Class ExampleTests
         Return UI.Named(f, "lblResult").Text
     End Function
 
-    Private Function Within(ByVal seconds As Double, ByVal condition As Func(Of Boolean)) As Boolean
-        Dim until As Date = Now.AddSeconds(seconds)
-        Do Until condition() OrElse Now > until
-            Application.DoEvents()
-        Loop
-        Return condition()
-    End Function
-
     <Fact>
     Public Sub Licence_WithoutItsKeyEachLibraryShowsTheTrialFormAndThenWorks()
         Dim links As New List(Of Boolean), result As String = Nothing
@@ -60,9 +52,9 @@ Public Class ExampleTests
                          UI.Closes(bln)
                      End Sub,
                      Sub(noti)
-                         Within(0.5, Function() False)
+                         UI.Within(0.5, Function() False)
                          UI.Press(UI.Label(noti, "Option one"))
-                         Within(3, Function() Not noti.Visible)
+                         UI.Within(3, Function() Not noti.Visible)
                          keep()
                          UI.Click(main, "Quick notification")
                      End Sub,
@@ -73,13 +65,13 @@ Public Class ExampleTests
                      Sub(tip)
                          UI.Press(tip.Controls.OfType(Of CheckBox)().Single())
                          UI.PressButton(tip, "Ok")
-                         Within(3, Function() Not tip.Visible)
+                         UI.Within(3, Function() Not tip.Visible)
                          keep()
                          UI.Click(main, "Suggest")
                      End Sub,
                      Sub(suggest)
                          UI.Press(suggest)
-                         Within(3, Function() Not suggest.Visible)
+                         UI.Within(3, Function() Not suggest.Visible)
                          keep()
                          main.Close()
                      End Sub)

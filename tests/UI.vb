@@ -107,16 +107,23 @@ Friend Class UI
         Xdo("mousemove " & p.X & " " & p.Y & " click 1")
     End Sub
 
+    ''' <summary>Runs the window loop until the condition holds or the seconds pass; returns whether it holds.</summary>
+    Public Shared Function Within(ByVal seconds As Double, ByVal condition As Func(Of Boolean)) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until condition() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Return condition()
+    End Function
+
     ''' <summary>
     ''' Waits until the balloon has taken the click or key that closes it (it reads the pointer
     ''' itself), then takes the pointer away: a balloon that opens beneath a still pointer hears of no
     ''' MouseEnter under X, and its buttons' MouseLeave handlers expect one.
     ''' </summary>
     Public Shared Sub Closes(ByVal balloon As Form)
-        Dim until As Date = Now.AddSeconds(2)
-        Do While balloon.Visible AndAlso balloon.DialogResult = DialogResult.None AndAlso Now < until
-            Application.DoEvents()
-        Loop
+        Within(2, Function() Not balloon.Visible OrElse balloon.DialogResult <> DialogResult.None)
         Xdo("mousemove 1279 1023")
     End Sub
 

@@ -124,16 +124,6 @@ Public Class VBTestTests
         Assert.False(stopOnClose)
     End Sub
 
-    ''' <summary>Waits, answering nothing, until the balloon goes by itself.</summary>
-    Private Function Vanishes(ByVal balloon As Form, ByVal seconds As Integer) As Boolean
-        Dim until As Date = Now.AddSeconds(seconds)
-        Do While balloon.Visible AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Return Not balloon.Visible
-    End Function
-
     <Fact>
     Public Sub TipButtons_CloseOnClickAndAfterTheSpeechAndReportTheCheckBox()
         Dim main As Form1 = Nothing, clickClosed, speechClosed As Boolean
@@ -143,7 +133,7 @@ Public Class VBTestTests
                 End Sub,
                 Sub(tip)
                     UI.Press(tip.Controls.OfType(Of Label)().First())
-                    clickClosed = Vanishes(tip, 2)
+                    clickClosed = UI.Within(2, Function() Not tip.Visible)
                     main.Button15.PerformClick()
                 End Sub,
                 Sub(tip)
@@ -152,7 +142,7 @@ Public Class VBTestTests
                     main.Button38.PerformClick()
                 End Sub,
                 Sub(tip)
-                    speechClosed = Vanishes(tip, 10)
+                    speechClosed = UI.Within(10, Function() Not tip.Visible)
                     main.Close()
                 End Sub)
         Assert.True(clickClosed)
@@ -190,7 +180,7 @@ Public Class VBTestTests
                     ' Suggest 3's click opened tip 5.
                     names.Add(tip.Name)
                     UI.Press(tip.Controls.OfType(Of Label)().First())
-                    Vanishes(tip, 2)
+                    UI.Within(2, Function() Not tip.Visible)
                     main.Button19.PerformClick()
                 End Sub,
                 Sub(tip)
@@ -219,7 +209,7 @@ Public Class VBTestTests
                     quick = noti.Bounds
                     ' Its close button; no other notification opens while one is shown.
                     UI.Press(noti.Controls.OfType(Of PictureBox)().Single())
-                    Vanishes(noti, 2)
+                    UI.Within(2, Function() Not noti.Visible)
                     main.Button22.PerformClick()
                 End Sub,
                 Sub(noti)
@@ -330,7 +320,7 @@ Public Class VBTestTests
                     tipText = tip.Controls.OfType(Of Label)().First().Text
                     speed = main.Balloon1.CharSpeed
                     ' The tip closes once the character has said the five words.
-                    spoken = Vanishes(tip, 5)
+                    spoken = UI.Within(5, Function() Not tip.Visible)
                     speak.Close()
                 End Sub)
         Assert.Equal("Good morning to you all.", tipText)
@@ -349,17 +339,14 @@ Public Class VBTestTests
                 End Sub,
                 Sub(custom1)
                     UI.Press(UI.Named(custom1, "BdButton1"), 3)
-                    closed.Add(Vanishes(custom1, 2))
+                    closed.Add(UI.Within(2, Function() Not custom1.Visible))
                 End Sub,
                 Sub(custom2)
                     UI.Press(UI.Named(custom2, "lblOptButton1"))
                     ' The option's message box is answered by the next step, while this one waits.
-                    Dim until As Date = Now.AddSeconds(5)
-                    Do While reports.Count = 0 AndAlso Now < until
-                        Application.DoEvents()
-                    Loop
+                    UI.Within(5, Function() reports.Count > 0)
                     UI.Press(UI.Named(custom2, "btnClose"))
-                    closed.Add(Vanishes(custom2, 2))
+                    closed.Add(UI.Within(2, Function() Not custom2.Visible))
                     main.Button37.PerformClick()
                 End Sub,
                 Answer(reports),
@@ -367,7 +354,7 @@ Public Class VBTestTests
                     ' Alt+I is the Ignore button's mnemonic.
                     UI.Press(UI.Named(custom3, "Label1"))
                     UI.Xdo("key alt+i")
-                    closed.Add(Vanishes(custom3, 2))
+                    closed.Add(UI.Within(2, Function() Not custom3.Visible))
                     main.Close()
                 End Sub)
         Assert.Equal({"You pressed the OptionButton."}, reports)
@@ -387,10 +374,7 @@ Public Class VBTestTests
                     Application.DoEvents()
                     during = bln.Location
                     UI.Xdo("mouseup 1")
-                    Dim until As Date = Now.AddSeconds(2)
-                    Do While bln.Left < 0 AndAlso Now < until
-                        Application.DoEvents()
-                    Loop
+                    UI.Within(2, Function() bln.Left >= 0)
                     left = character.Left
                     after = bln.Bounds
                     UI.PressButton(bln, "Ok")
