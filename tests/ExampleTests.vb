@@ -135,8 +135,7 @@ Public Class ExampleTests
                      AboutBox(about),
                      AddressOf PickXPArrow,
                      Sub(dialog)
-                         dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = skin
-                         UI.Click(dialog, "Open")
+                         UI.OpenFile(dialog, skin)
                      End Sub,
                      AboutBox(about))
             frmExample.Main()

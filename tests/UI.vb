@@ -101,6 +101,12 @@ Friend Class UI
         Find(Of Button)(parent, Function(b) b.Text.Replace("&", "") = caption).PerformClick()
     End Sub
 
+    ''' <summary>Answers Mono's file dialog: types the file's path into its file name box and opens it.</summary>
+    Public Shared Sub OpenFile(ByVal dialog As Form, ByVal path As String)
+        dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+        Click(dialog, "Open")
+    End Sub
+
     ''' <summary>Moves the pointer onto the control and clicks it through the X server, as a mouse does.</summary>
     Public Shared Sub Press(ByVal ctl As Control, Optional ByVal x As Integer = -1)
         Dim p As Point = ctl.PointToScreen(New Point(If(x < 0, ctl.Width \ 2, x), ctl.Height \ 2))

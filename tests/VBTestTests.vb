@@ -286,9 +286,7 @@ Public Class VBTestTests
                     f.Close()
                 End Sub,
                 Sub(dialog)
-                    ' The file dialog: the file is typed in and opened.
-                    dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = skin
-                    UI.Click(dialog, "Open")
+                    UI.OpenFile(dialog, skin)
                 End Sub,
                 Answer(reports),
                 Sub(bln)
