@@ -126,7 +126,7 @@ Public Class VBTestTests
 
     <Fact>
     Public Sub TipButtons_CloseOnClickAndAfterTheSpeechAndReportTheCheckBox()
-        Dim main As Form1 = Nothing, clickClosed, speechClosed As Boolean
+        Dim main As Form1 = Nothing, clickClosed, speechClosed As Boolean, suggested As String = Nothing
         RunDemo(Sub(f)
                     main = CType(f, Form1)
                     main.Button13.PerformClick()
@@ -137,12 +137,17 @@ Public Class VBTestTests
                     main.Button15.PerformClick()
                 End Sub,
                 Sub(tip)
-                    UI.Press(tip.Controls.OfType(Of CheckBox)().Single())
+                    ' Clicking the check box's text ticks the box.
+                    UI.Press(UI.Label(tip, "Do not show this tip again."))
                     UI.PressButton(tip, "Ok")
                     main.Button38.PerformClick()
                 End Sub,
                 Sub(tip)
                     speechClosed = UI.Within(10, Function() Not tip.Visible)
+                    main.Button16.PerformClick()
+                End Sub,
+                Sub(s)
+                    suggested = s.Name
                     main.Close()
                 End Sub)
         Assert.True(clickClosed)
@@ -150,12 +155,14 @@ Public Class VBTestTests
         Assert.False(main.Button15.Enabled)
         ' The character's RequestComplete, handed to Balloon1, closes the tip once it has spoken.
         Assert.True(speechClosed)
+        ' Once the speech has closed the tip, the balloon counts as closed and a suggest shows.
+        Assert.Equal("frmSuggest", suggested)
     End Sub
 
     <Fact>
     Public Sub SuggestButtons_ChainTipsAndSuggestsAndTakeTheirImages()
         Dim main As Form1 = Nothing, sizes As New List(Of Size), names As New List(Of String)
-        Dim shaped As New List(Of Boolean)
+        Dim shaped As New List(Of Boolean), tip5 As Rectangle, characterTop As Integer
         Dim clickSuggest = Sub(s As Form)
                                names.Add(s.Name)
                                sizes.Add(s.Size)
@@ -177,8 +184,10 @@ Public Class VBTestTests
                 clickSuggest,
                 clickSuggest,
                 Sub(tip)
-                    ' Suggest 3's click opened tip 5.
+                    ' Suggest 3's click opened tip 5, on screen above the character, which the click did not drag.
                     names.Add(tip.Name)
+                    tip5 = tip.Bounds
+                    characterTop = character.Top
                     UI.Press(tip.Controls.OfType(Of Label)().First())
                     UI.Within(2, Function() Not tip.Visible)
                     main.Button19.PerformClick()
@@ -194,6 +203,8 @@ Public Class VBTestTests
         Assert.Equal({"frmSuggest", "frmTipBalloon", "frmSuggest", "frmSuggest", "frmTipBalloon"}, names)
         Assert.Equal({New Size(40, 40), New Size(39, 39), New Size(46, 28), New Size(114, 35)}, sizes)
         Assert.Equal({True, True, True}, shaped)
+        Assert.True(Screen.PrimaryScreen.Bounds.Contains(tip5), tip5.ToString())
+        Assert.Equal(characterTop, tip5.Bottom)
     End Sub
 
     <Fact>

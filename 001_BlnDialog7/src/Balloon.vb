@@ -1930,6 +1930,7 @@ Public Class Balloon
             ' If than close the request tip
             If miVisibleBalloon = VisibleBalloonConst.TipBalloonVisible Then
                 mfrmBalloon.Close()
+                miVisibleBalloon = VisibleBalloonConst.NoneVisible
             End If
             ' Now we reset the request
             moRequestSpeak = Nothing

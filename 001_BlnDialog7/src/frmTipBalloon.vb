@@ -549,7 +549,7 @@ Friend Class frmTipBalloon
     Private Sub pctButtons_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         CloseTip()
     End Sub
-    Private Sub lblCheckBox_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblCheckBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblCheckBox.Click
         chkCheckBox.Checked = Not chkCheckBox.Checked
     End Sub
     ''' <summary>

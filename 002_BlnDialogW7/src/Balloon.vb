@@ -1198,7 +1198,7 @@ Public Class Balloon
 
     Public Sub SetRequestComplete(ByVal Request As Object) Implements IBalloonCOMIncoming.SetRequestComplete
         If moRequestSpeak Is Request Then
-            If miVisibleBalloon = VisibleBalloonConst.TipBalloonVisible Then mfrmBalloon.Close()
+            If miVisibleBalloon = VisibleBalloonConst.TipBalloonVisible Then mfrmBalloon.Close() : miVisibleBalloon = VisibleBalloonConst.NoneVisible
             moRequestSpeak = Nothing
         End If
     End Sub

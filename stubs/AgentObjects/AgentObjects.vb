@@ -77,6 +77,7 @@ Public Class IAgentCtlCharacterEx
     Private WithEvents mWindow As New Form
     Private mGrip As Point
     Private mDragging As Boolean
+    Private mPressed As Boolean
 
     Public Property TTSModeID As String
 
@@ -182,10 +183,12 @@ Public Class IAgentCtlCharacterEx
 
     Private Sub mWindow_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles mWindow.MouseDown
         mGrip = e.Location
+        mPressed = True
     End Sub
 
     Private Sub mWindow_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles mWindow.MouseMove
-        If e.Button <> MouseButtons.Left Then Exit Sub
+        ' A drag starts only from a press on the character itself.
+        If e.Button <> MouseButtons.Left OrElse Not mPressed Then Exit Sub
         If Not mDragging Then
             mDragging = True
             mAgent.RaiseDrag(True, mId, e)
@@ -194,6 +197,7 @@ Public Class IAgentCtlCharacterEx
     End Sub
 
     Private Sub mWindow_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles mWindow.MouseUp
+        mPressed = False
         If Not mDragging Then Exit Sub
         mDragging = False
         mAgent.RaiseDrag(False, mId, e)
