@@ -46,6 +46,8 @@ Friend Class ArrowStyleVEditor
                     Case 2
                         miValue = BlnDialogW7.Balloon.ArrowStyleConst.MSWindowsXP
                 End Select
+                RemoveHandler ctlAStyleVControl.ValueChanged, AddressOf ValueChanged
+                ctlAStyleVControl.Dispose()
             End If
         End If
 

@@ -1300,10 +1300,12 @@ Public Class Balloon
             Dim request As System.Net.WebRequest
             request = System.Net.WebRequest.Create(URL)
 
-            Dim httpresponse As System.Net.WebResponse
-            httpresponse = request.GetResponse()
-            TransparencyKeyPalette = New Bitmap(httpresponse.GetResponseStream)
-            httpresponse.Close()
+            ' The bitmap reads its stream for as long as it lives, so it gets a copy that stays open.
+            Dim ms As New IO.MemoryStream
+            Using httpresponse As System.Net.WebResponse = request.GetResponse()
+                httpresponse.GetResponseStream().CopyTo(ms)
+            End Using
+            TransparencyKeyPalette = New Bitmap(ms)
 
         Catch
             TransparencyKeyPalette = Nothing
@@ -1318,10 +1320,12 @@ Public Class Balloon
             Dim request As System.Net.WebRequest
             request = System.Net.WebRequest.Create(URL)
 
-            Dim httpresponse As System.Net.WebResponse
-            httpresponse = request.GetResponse()
-            bitmapVariable = New Bitmap(httpresponse.GetResponseStream)
-            httpresponse.Close()
+            ' The bitmap reads its stream for as long as it lives, so it gets a copy that stays open.
+            Dim ms As New IO.MemoryStream
+            Using httpresponse As System.Net.WebResponse = request.GetResponse()
+                httpresponse.GetResponseStream().CopyTo(ms)
+            End Using
+            bitmapVariable = New Bitmap(ms)
 
         Catch
             bitmapVariable = Nothing
@@ -1335,6 +1339,7 @@ Public Class Balloon
         Dim strFile As String
         Dim strAll() As String
         Dim sz As Single
+        Dim httpresponse As System.Net.WebResponse = Nothing
 
         'Read the stream from a URL into a MemoryStream.
         Dim ms As New IO.MemoryStream
@@ -1344,11 +1349,8 @@ Public Class Balloon
             Dim request As System.Net.WebRequest
             request = System.Net.WebRequest.Create(URL)
 
-            'Define params
-            request.Credentials = System.Net.CredentialCache.DefaultCredentials
-
             'Get the response strem
-            Dim httpresponse As System.Net.WebResponse = request.GetResponse
+            httpresponse = request.GetResponse
 
             'Get a stream to access the file
             Dim httpstream As System.IO.Stream = httpresponse.GetResponseStream()
@@ -1368,7 +1370,8 @@ Public Class Balloon
             'Seek to the begining of the stream
             ms.Position = 0
 
-            'Create a new resource reader with the skin
+            'Create a new resource reader with the skin, once its records are known to be safe to read
+            CheckSkin(ms.ToArray())
             r = New System.Resources.ResourceReader(ms)
 
             Dim dict As DictionaryEntry
@@ -1420,8 +1423,11 @@ Public Class Balloon
                 End If
             Next
         Catch exc As Exception
-            URL = Nothing
+            Throw New BalloonDialogException(exc.Message, exc.InnerException)
         Finally
+            If Not (httpresponse Is Nothing) Then
+                httpresponse.Close()
+            End If
             If Not (r Is Nothing) Then
                 r.Close()
             End If

@@ -82,4 +82,49 @@ Friend Module modGeneral
 
 #End Region
 
+#Region " Skins "
+
+    ''' <summary>
+    ''' Throws unless the skin is a version 2 resource file whose records are plain values or
+    ''' bitmaps. A ResourceReader creates whatever object a record names, so a skin is read only after
+    ''' this check; a version 1 file names no type for its records that a reader can check.
+    ''' </summary>
+    Friend Sub CheckSkin(ByVal skin() As Byte)
+        Dim header As New IO.BinaryReader(New IO.MemoryStream(skin))
+        ' The magic number and the header version, then the reader and set names that the count skips.
+        header.ReadInt64()
+        header.BaseStream.Seek(header.ReadInt32(), IO.SeekOrigin.Current)
+        If header.ReadInt32() <> 2 Then Throw New Runtime.Serialization.SerializationException("The skin is not a version 2 resource file.")
+
+        Dim reader As New Resources.ResourceReader(New IO.MemoryStream(skin))
+        Try
+            Dim records As IDictionaryEnumerator = reader.GetEnumerator()
+            Dim sType As String = Nothing, bData() As Byte = Nothing
+            ' Only the keys are read here: a record's value would be created by the reader.
+            Do While records.MoveNext()
+                reader.GetResourceData(CStr(records.Key), sType, bData)
+                If Not sType.StartsWith("ResourceTypeCode.") Then
+                    Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                    formatter.Binder = New SkinBinder
+                    Using TryCast(formatter.Deserialize(New IO.MemoryStream(bData)), IDisposable)
+                    End Using
+                End If
+            Loop
+        Finally
+            reader.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Lets a serialized skin record hold a bitmap and no other object.</summary>
+    Private Class SkinBinder
+        Inherits Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            If typeName = "System.Drawing.Bitmap" AndAlso New Reflection.AssemblyName(assemblyName).Name = "System.Drawing" Then Return GetType(Bitmap)
+            Throw New Runtime.Serialization.SerializationException("A skin record may not hold a " & typeName & ".")
+        End Function
+    End Class
+
+#End Region
+
 End Module
