@@ -29,8 +29,12 @@ Public Class BalloonTests
     <Fact>
     Public Sub Message_ShowsTextCaptionAndButtonsAndReturnsThePressedButton()
         Dim bln As Balloon = NewBalloon()
-        Dim texts As New List(Of String), result As Balloon.MessageBalloonResult
+        Dim texts As New List(Of String), result As Balloon.MessageBalloonResult, opacity As Double
+        ' A fade-in ends at the balloon's opacity.
+        bln.Opacity = 0.5
+        bln.ShowEffect = Balloon.ShowEffectsConst.FadeIn
         Using New UI(Sub(f)
+                         opacity = f.Opacity
                          texts.AddRange(From l In f.Controls.OfType(Of Label)() Select l.Text)
                          texts.AddRange(From p In f.Controls.OfType(Of PictureBox)() Select p.Controls(0).Text)
                          UI.PressButton(f, "No")
@@ -39,6 +43,7 @@ Public Class BalloonTests
         End Using
         Assert.Equal(Balloon.MessageBalloonResult.No, result)
         Assert.Equal({"Question", "Save the changes?", "&Yes", "&No", "&Cancel"}, texts)
+        Assert.Equal(0.5, opacity, 2)
     End Sub
 
     <Fact>
@@ -116,9 +121,12 @@ Public Class BalloonTests
         Assert.Equal(1, bln.FormBalloon.ButtonPressed)
         Assert.Equal("x", bln.FormBalloon.TextBoxText)
 
-        ' An option closes the balloon as well, and is read back in OptionPressed.
+        ' An option closes the balloon as well, and is read back in OptionPressed. A preset text shows selected.
         prepare(Balloon.TextBoxEnterActionConst.NewLine)
+        bln.FormBalloon.TextBoxText = "preset"
+        Dim selected As String = Nothing
         Using New UI(Sub(f)
+                         selected = f.Controls.OfType(Of TextBox)().Single().SelectedText
                          UI.Press(UI.Label(f, "Option two"))
                          UI.Closes(f)
                      End Sub)
@@ -126,6 +134,7 @@ Public Class BalloonTests
         End Using
         Assert.Equal(0, bln.FormBalloon.ButtonPressed)
         Assert.Equal(2, bln.FormBalloon.OptionPressed)
+        Assert.Equal("preset", selected)
     End Sub
 
     <Fact>
@@ -141,6 +150,22 @@ Public Class BalloonTests
             bln.TipBalloon("A tip", 7, True, "Check me", 0)
             UI.Within(5, Function() tips.Count = 1)
         End Using
+        ' Without a check box, Tab keeps to the button, which Enter then presses. The keys go to the
+        ' window under the pointer; Tab lands on btnCatchFocus, the tip's only tab stop.
+        Using New UI(Sub(tip)
+                         UI.Xdo("mousemove " & tip.Left + tip.Width \ 2 & " " & tip.Top + tip.Height \ 2)
+                         UI.Named(tip, "btnCatchFocus").Focus()
+                         UI.Xdo("key Return")
+                     End Sub)
+            bln.TipBalloon("A tip", 10, True, Nothing, 0)
+            UI.Within(5, Function() tips.Count = 2)
+        End Using
+        ' Alt and the button's access key press it once.
+        Using New UI(Sub(tip) UI.Xdo("mousemove " & tip.Left + tip.Width \ 2 & " " & tip.Top + tip.Height \ 2 & " key alt+o"))
+            bln.TipBalloon("A tip", 11, True, Nothing, 0)
+            UI.Within(5, Function() tips.Count = 3)
+            UI.Within(1, Function() tips.Count > 3)
+        End Using
         Using New UI(Sub(tip) shown = tip)
             bln.TipBalloon("A tip that times out", 8, False, Nothing, 300)
             Assert.True(UI.Within(5, Function() shown IsNot Nothing AndAlso Not shown.Visible))
@@ -149,12 +174,30 @@ Public Class BalloonTests
             bln.Suggest(4, 0)
             UI.Within(5, Function() suggests.Count = 1)
         End Using
+        ' A custom image whose first opaque run on a row reaches its right edge keeps that run in the
+        ' window's shape; the fade-in ends at the balloon's opacity.
+        Dim image As New Bitmap(20, 20), shape As Boolean, opacity As Double
+        Using g As Graphics = Graphics.FromImage(image)
+            g.Clear(Color.Magenta)
+            g.FillRectangle(Brushes.Red, 10, 0, 10, 10)
+            g.FillRectangle(Brushes.Red, 0, 10, 15, 10)
+        End Using
+        bln.SuggestImage = image
+        bln.TransparencyKeyPalette = Nothing
+        bln.Opacity = 0.5
+        bln.ShowEffect = Balloon.ShowEffectsConst.FadeIn
         shown = Nothing
-        Using New UI(Sub(suggest) shown = suggest)
+        Using New UI(Sub(suggest)
+                         shown = suggest
+                         shape = suggest.Region.IsVisible(15, 5) AndAlso Not suggest.Region.IsVisible(5, 5)
+                         opacity = suggest.Opacity
+                     End Sub)
             bln.Suggest(9, 300)
             Assert.True(UI.Within(5, Function() shown IsNot Nothing AndAlso Not shown.Visible))
         End Using
-        Assert.Equal({"7:True"}, tips)
+        Assert.True(shape)
+        Assert.Equal(0.5, opacity, 2)
+        Assert.Equal({"7:True", "10:False", "11:False"}, tips)
         Assert.Equal({4}, suggests)
     End Sub
 
@@ -201,6 +244,28 @@ Public Class BalloonTests
         End Using
         Assert.Equal({"5:2:typed"}, options)
         Assert.Equal(2, bln.NotificationBalloon.OptionPressed)
+
+        ' Its close button stops its time-out, which then leaves the next balloon alone.
+        bln.ResetNotificationBalloon()
+        With bln.NotificationBalloon
+            .ArrowPoint = New Point(600, 500)
+            .Text = "Closes in a while"
+            .TimeOut = 300
+            .CloseButton = True
+        End With
+        Dim tip As Form = Nothing
+        Using New UI(Sub(noti)
+                         UI.Press(noti.Controls.OfType(Of PictureBox)().Single())
+                         UI.Closes(noti)
+                     End Sub,
+                     Sub(f) tip = f)
+            bln.ShowNotificationBalloonDialog()
+            bln.TipBalloon("A tip", 12, False, Nothing, 0)
+            UI.Within(5, Function() tip IsNot Nothing)
+            UI.Within(1, Function() False)
+            bln.HideBalloonToMove()
+            Assert.True(tip.Right <= 0, tip.Bounds.ToString())
+        End Using
     End Sub
 
 End Class

@@ -109,6 +109,14 @@ Public Class ExampleTests
         UI.Xdo("mousemove " & p.X - 3 & " " & p.Y & " mousemove " & p.X & " " & p.Y & " click 1")
     End Sub
 
+    ''' <summary>Names the first style, MSAgent, with the pointer, then leaves the drop-down by a click beside it, taking nothing.</summary>
+    Private Sub HoverAgentArrow(ByVal dropDown As Form)
+        Dim arrows As Control = UI.Named(dropDown, "pctArrows")
+        Dim p As Point = arrows.PointToScreen(New Point(arrows.Width \ 6, arrows.Height \ 2))
+        Dim away As Point = Application.OpenForms("frmExample").PointToScreen(New Point(70, 390))
+        UI.Xdo("mousemove " & p.X - 3 & " " & p.Y & " mousemove " & p.X & " " & p.Y & " mousemove " & away.X & " " & away.Y & " click 1")
+    End Sub
+
     ''' <summary>The About box is the trial form without its trial rows; its Ok closes it.</summary>
     Private Function AboutBox(ByVal shown As List(Of Boolean)) As Action(Of Form)
         Return Sub(about)
@@ -147,6 +155,21 @@ Public Class ExampleTests
         Assert.Equal({True, True}, about)
         Assert.Null(main.Balloon1.About)
         Assert.Null(main.Balloon7.About)
+    End Sub
+
+    <Fact>
+    Public Sub ArrowStyleEditor_LeftWithoutAClickKeepsTheStyle()
+        Dim main As frmExample = Nothing
+        Using New UI(UI.TrialForm, UI.TrialForm,
+                     Sub(f)
+                         main = CType(f, frmExample)
+                         OpenEditor(main.pgBalloon7, "ArrowStyle")
+                         f.Close()
+                     End Sub,
+                     AddressOf HoverAgentArrow)
+            frmExample.Main()
+        End Using
+        Assert.Equal(BlnDialog7.Balloon.ArrowStyleConst.MSOffice, main.Balloon7.ArrowStyle)
     End Sub
 
 End Class

@@ -340,13 +340,17 @@ Public Class VBTestTests
 
     <Fact>
     Public Sub CustomBalloonButtons_CloseOnTheirButtonsAndKeys()
-        Dim main As Form1 = Nothing, reports As New List(Of String), closed As New List(Of Boolean)
+        Dim main As Form1 = Nothing, reports As New List(Of String), closed As New List(Of Boolean), fits As Boolean
         RunDemo(Sub(f)
                     main = CType(f, Form1)
                     main.Button35.PerformClick()
                     main.Button36.PerformClick()
                 End Sub,
                 Sub(custom1)
+                    ' A larger font widens the button's text to fit.
+                    Dim caption As Label = UI.Named(custom1, "BdButton1").Controls.OfType(Of Label)().Single()
+                    UI.Named(custom1, "BdButton1").Font = New Font("Verdana", 11)
+                    fits = caption.Width = caption.PreferredWidth
                     UI.Press(UI.Named(custom1, "BdButton1"), 3)
                     closed.Add(UI.Within(2, Function() Not custom1.Visible))
                 End Sub,
@@ -368,6 +372,7 @@ Public Class VBTestTests
                 End Sub)
         Assert.Equal({"You pressed the OptionButton."}, reports)
         Assert.Equal({True, True, True}, closed)
+        Assert.True(fits)
     End Sub
 
     <Fact>

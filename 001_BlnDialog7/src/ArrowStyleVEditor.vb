@@ -51,6 +51,8 @@ Friend Class ArrowStyleVEditor
                     Case 2
                         llArrowStye = Balloon.ArrowStyleConst.MSWindowsXP
                 End Select
+                RemoveHandler voAStyleEditorCtrl.ValueChanged, AddressOf Me.ValueChanged
+                voAStyleEditorCtrl.Dispose()
             End If
 
         End If

@@ -5,6 +5,10 @@ Friend Class ArrowStyleVEditorCtrl
     ''' Selected style: 0, 1 or 2, in the order of the name constants.
     ''' </summary>
     Friend miEditorValue As Integer
+    ''' <summary>
+    ''' Style under the pointer, which a click makes the selected one.
+    ''' </summary>
+    Private miHoverValue As Integer
     Private Const STR_MSAGENT As String = "MSAgent"
     Private Const STR_MSOFFICE As String = "MSOffice"
     Private Const STR_MSWINDOWSXP As String = "MSWindowsXP"
@@ -24,7 +28,8 @@ Friend Class ArrowStyleVEditorCtrl
     '  "Dispara" El Evento "ValueChanged" Con El Nuevo Valor Seleccionado
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Sub pctArrows_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pctArrows.MouseDown
-        ' Carries no index; handlers read miEditorValue as last set by MouseMove.
+        ' Carries no index; handlers read miEditorValue, the style last named by MouseMove.
+        miEditorValue = miHoverValue
         RaiseEvent ValueChanged(Me, e)
     End Sub
 
@@ -40,13 +45,13 @@ Friend Class ArrowStyleVEditorCtrl
         With e
             Select Case .X
                 Case 0 To iPart
-                    miEditorValue = 0
+                    miHoverValue = 0
                     lblSelName.Text = STR_MSAGENT
                 Case iPart To iPart * 2
-                    miEditorValue = 1
+                    miHoverValue = 1
                     lblSelName.Text = STR_MSOFFICE
                 Case iPart * 2 To iPart * 3
-                    miEditorValue = 2
+                    miHoverValue = 2
                     lblSelName.Text = STR_MSWINDOWSXP
             End Select
         End With
@@ -60,6 +65,7 @@ Friend Class ArrowStyleVEditorCtrl
     Friend Sub SetActualValue(ByVal iActualValue As Integer)
         ' A value outside 0 to 2 is stored but leaves the label unchanged.
         miEditorValue = iActualValue
+        miHoverValue = iActualValue
         Select Case iActualValue
             Case 0 : lblSelName.Text = STR_MSAGENT
             Case 1 : lblSelName.Text = STR_MSOFFICE

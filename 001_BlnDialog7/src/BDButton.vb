@@ -90,14 +90,16 @@ Public Class BDButton
     End Sub
 
     Private Sub RemoveLabel()
-        If mlblButton IsNot Nothing Then Me.Controls.Remove(mlblButton)
+        If mlblButton IsNot Nothing Then mlblButton.Dispose()
+        mlblButton = Nothing
     End Sub
 
     Private Sub CenterLabelsButtons()
         If mlblButton Is Nothing Then Exit Sub
-        ' Width is read while AutoSize is still on, then fixed. Example: an 80x24 frame and a
+        ' Width is read with AutoSize on, then fixed. Example: an 80x24 frame and a
         ' 50x13 label give X = 15, Y = CInt(5.5) = 6. Paint restores this position after the
         ' pressed offset.
+        mlblButton.AutoSize = True
         Dim iX, iY As Integer, iW As Integer = mlblButton.Width
         mlblButton.AutoSize = False
         mlblButton.Width = iW
@@ -149,6 +151,7 @@ Public Class BDButton
     Private Sub SetSkin(ByRef sSkinPath As String)
         Dim rrResourceReader As Resources.ResourceReader, deRecord As DictionaryEntry
         Try
+            CheckSkin(IO.File.ReadAllBytes(sSkinPath))
             rrResourceReader = New Resources.ResourceReader(sSkinPath)
             Dim sVal() As String, recKey
             Dim RecEnum As System.Collections.IDictionaryEnumerator = rrResourceReader.GetEnumerator()
@@ -164,7 +167,7 @@ Public Class BDButton
                         sVal = Split(deRecord.Value, ";")
                         Me.Font = New Font(sVal(0), CSng(sVal(1)), CInt(sVal(2)), GraphicsUnit.Point, 0)
                     Case "FocusFrameColor"
-                        mcolorFocusFrameColor = Color.FromArgb(deRecord.Value)
+                        Me.FocusFrameColor = Color.FromArgb(deRecord.Value)
                     Case "ButtonImage"
                         Me.ButtonImage = deRecord.Value
                     Case "TranspPalette"
@@ -217,6 +220,7 @@ Public Class BDButton
         End Get
         Set(ByVal Value As Color)
             mcolorFocusFrameColor = Value
+            mPenFocus.Dispose()
             mPenFocus = New Pen(mcolorFocusFrameColor)
             mPenFocus.EndCap = Drawing2D.LineCap.Flat
             mPenFocus.StartCap = Drawing2D.LineCap.Flat
@@ -348,8 +352,8 @@ Public Class BDButton
         ' Si Se "Cae" De La Instancia(UserControl)
         Dim bInsideControl As Boolean
         ' MouseLeave also fires on moving onto the label, so the button goes flat only outside
-        ' bounds computed from the form position plus the control offset.
-        With Me.ParentForm
+        ' bounds computed from the form's client area position plus the control offset.
+        With Me.ParentForm.RectangleToScreen(Me.ParentForm.ClientRectangle)
             bInsideControl = (MousePosition.X >= .Left + Me.Left) And (MousePosition.X < .Left + Me.Left + Me.Width) And _
                                 (MousePosition.Y >= .Top + Me.Top) And (MousePosition.Y < .Top + Me.Top + Me.Height)
         End With
@@ -371,7 +375,7 @@ Public Class BDButton
         If Me.ParentForm Is Nothing Then Exit Sub
         ' Si Se Suelta El Botón Dentro De La Instancia(UserControl)
         Dim bInsideControl As Boolean
-        With Me.ParentForm
+        With Me.ParentForm.RectangleToScreen(Me.ParentForm.ClientRectangle)
             bInsideControl = (MousePosition.X >= .Left + Me.Left) And (MousePosition.X < .Left + Me.Left + Me.Width) And _
                                     (MousePosition.Y >= .Top + Me.Top) And (MousePosition.Y < .Top + Me.Top + Me.Height)
         End With

@@ -1200,6 +1200,7 @@ Public Class Balloon
     ''</code></example>
     ''' </remarks>
     Public Sub HideBalloon() Implements IBalloonCOMIncoming.HideBalloon
+        If mfrmBalloon Is Nothing Then Exit Sub
         mfrmBalloon.Close()
         miVisibleBalloon = VisibleBalloonConst.NoneVisible
     End Sub
@@ -1858,6 +1859,7 @@ Public Class Balloon
         Dim sFntSize As Single
 
         Try
+            CheckSkin(IO.File.ReadAllBytes(sSkinPath))
             rrReader = New ResourceReader(sSkinPath)
 
             For Each drCol In rrReader

@@ -1027,15 +1027,15 @@ Public Class BalloonIt
 
         Me.Opacity = 0
         Me.Visible = True
-        ' Single steps of 0.1 may not land exactly on 1, so the loop can end below it. The lines
-        ' after the loop set full opacity.
-        For ii = 0 To 1 Step 0.1
+        ' Single steps of 0.1 may not land exactly on the balloon's opacity, so the loop can end
+        ' below it. The lines after the loop set it.
+        For ii = 0 To pBalloon.Opacity Step 0.1
             Me.Opacity = ii
             Me.Refresh()
             System.Threading.Thread.Sleep(1)
         Next
 
-        Me.Opacity = 1
+        Me.Opacity = pBalloon.Opacity
         Me.Refresh()
 
     End Sub
@@ -1093,13 +1093,13 @@ Public Class BalloonIt
         Dim ii As Single
 
         Me.Opacity = 0
-        For ii = 0 To 1 Step 0.1
+        For ii = 0 To pBalloon.Opacity Step 0.1
             Me.Opacity = ii
             Me.Refresh()
             System.Threading.Thread.Sleep(1)
         Next
 
-        Me.Opacity = 1
+        Me.Opacity = pBalloon.Opacity
         Me.Refresh()
 
     End Sub

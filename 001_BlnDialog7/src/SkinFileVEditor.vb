@@ -39,6 +39,7 @@ Friend Class SkinFileVEditor
                     If .FileName <> Nothing Then _
                         lsSkinFileName = .FileName
                 End With
+                loSkinFile.Dispose()
             End If
 
 

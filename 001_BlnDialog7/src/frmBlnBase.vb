@@ -490,11 +490,14 @@ Friend Sub CreateFormRegion(ByVal iW As Integer, ByVal iH As Integer, _
     iTypes(iCont) = CByte(Drawing2D.PathPointType.Line)
   Next
 
-  ' Creating the path object
+  ' Creating the path object, in place of the last one
+  mregionPath.Dispose()
   mregionPath = New GraphicsPath(rPoints, iTypes)
 
-  ' Applying the region to the form
+  ' Applying the region to the form, in place of the last one
+  Dim oldRegion As Region = Me.Region
   Me.Region = New Region(mregionPath)
+  If oldRegion IsNot Nothing Then oldRegion.Dispose()
 
   ' Free resources
   rPoints = Nothing
@@ -544,9 +547,11 @@ Friend Sub SetSepLinePositionY()
 End Sub
 
 Private Sub DrawSepLine(ByVal e As System.Windows.Forms.PaintEventArgs)
-  e.Graphics.DrawLine(New Pen(pBalloon.LineColor), _
-                      24, miSepLinePosY, _
-                      21 + miBalloonWidth, miSepLinePosY)
+  Using penLine As New Pen(pBalloon.LineColor)
+    e.Graphics.DrawLine(penLine, _
+                        24, miSepLinePosY, _
+                        21 + miBalloonWidth, miSepLinePosY)
+  End Using
 End Sub
 
 
@@ -1203,15 +1208,15 @@ Private Sub EffectFadeIn()
   Dim iShoVal As Single
   Opacity = 0
   Visible = True
-  ' Adding a Single step of 0.1 collects rounding error, so the last step may stop short of 1.
-  ' Opacity is set to 1 afterwards, ending fully opaque rather than at pBalloon.Opacity.
-  For iShoVal = 0.0 To 1 Step 0.1
+  ' Adding a Single step of 0.1 collects rounding error, so the last step may stop short of
+  ' pBalloon.Opacity. Opacity is set to it afterwards.
+  For iShoVal = 0.0 To pBalloon.Opacity Step 0.1
     Opacity = iShoVal
     Refresh()
     System.Threading.Thread.Sleep(1)
   Next iShoVal
 
-  Opacity = 1
+  Opacity = pBalloon.Opacity
   Refresh()
 End Sub
 
@@ -1284,13 +1289,13 @@ End Sub
 Private Sub EffectFadeIn_SW()
   Dim iShoVal As Single
   Opacity = 0
-  For iShoVal = 0.0 To 1 Step 0.1
+  For iShoVal = 0.0 To pBalloon.Opacity Step 0.1
     Opacity = iShoVal
     Refresh()
     System.Threading.Thread.Sleep(1)
   Next iShoVal
 
-  Opacity = 1
+  Opacity = pBalloon.Opacity
   Refresh()
 End Sub
 

@@ -338,8 +338,8 @@ Friend Class frmFormBalloon
         txtTextBox.Multiline = True
         ' For example, a font 13 pixels high and 3 lines give a height of 47.
         txtTextBox.Size = New Size(miBalloonWidth, CInt(txtTextBox.Font.Height * pBalloon.FormBalloon.TextBoxLines) + 8)
-        If Len(txtTextBox.Text) Then txtTextBox.SelectAll()
         txtTextBox.Text = pBalloon.FormBalloon.TextBoxText
+        If Len(txtTextBox.Text) Then txtTextBox.SelectAll()
         txtTextBox.BackColor = pBalloon.TextBoxColor
 
         Me.Controls.Add(txtTextBox)

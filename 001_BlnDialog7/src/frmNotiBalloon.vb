@@ -126,9 +126,10 @@ End Sub
 
 ''' <summary>
 ''' The shared NotificationBalloon lists are emptied here, so anything reading Buttons or
-''' OptionButtons after close sees them empty.
+''' OptionButtons after close sees them empty. The time-out stops with the balloon, however it closes.
 ''' </summary>
 Private Sub frmNotiBalloon_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    If Not tmrTimeOut Is Nothing Then tmrTimeOut.Enabled = False
     ''Liberar memoria
     pBalloon.NotificationBalloon.OptionButtons.Clear()
     pBalloon.NotificationBalloon.Buttons.Clear()
@@ -931,10 +932,10 @@ Private Sub ColocarTextBox()
     ' Example: a 13-pixel font and 3 lines give a height of 47.
     txtTextBox.Size = New System.Drawing.Size(miBalloonWidth, txtTextBox.Font.Height * _
                                                 (pBalloon.NotificationBalloon.TextBoxLines) + 8)
+    txtTextBox.Text = pBalloon.NotificationBalloon.TextBoxText
     If Len(txtTextBox.Text()) <> 0 Then
         txtTextBox.SelectAll()
     End If
-    txtTextBox.Text = pBalloon.NotificationBalloon.TextBoxText
 
     txtTextBox.BackColor = pBalloon.TextBoxColor
     Me.Controls.Add(txtTextBox)

@@ -3,6 +3,7 @@ Friend Class frmShadow
 
     Public Sub New(ByVal parent As Form, ByVal rp As GraphicsPath)
         MyBase.New()
+        InitializeComponent()
         regionPath1 = rp
         ' Shows only the parent's shape minus the part the parent covers, so a 3-pixel fringe
         ' appears below and right. Needs parent.Region set.
@@ -16,7 +17,6 @@ Friend Class frmShadow
         Me.Location = loc
         Me.Size = parentForm1.Size
         AddHandler parentForm1.Move, AddressOf Me.OnParentFormMove
-        InitializeComponent()
     End Sub
 
 #Region "Codigo Propio"

@@ -76,7 +76,7 @@ Friend Class frmSuggest
         Select Case pBalloon.ShowEffect
             Case Balloon.ShowEffectsConst.FadeIn, _
                  Balloon.ShowEffectsConst.FadeInOut
-                ' Fade-in ends at full opacity, not at pBalloon.Opacity.
+                ' Fade-in ends at pBalloon.Opacity.
                 EffectFadeIn_SW()
             Case Balloon.ShowEffectsConst.Flashing
                 EffectFlashing_SW()
@@ -142,8 +142,11 @@ Friend Class frmSuggest
                 ' Closes a run still open at the row end. After the loop _column equals
                 ' _img.Width, so a run starting at 7 in a 10-wide row gets width 3.
                 If _bitmapProcessStarted Then
-                    If Not _ReturnedRegion Is Nothing Then
-                        _rectanguloActual = New Rectangle(_r, _row, _column - _r, 1)
+                    _rectanguloActual = New Rectangle(_r, _row, _column - _r, 1)
+                    If _bitmapHasStarted Then
+                        _bitmapHasStarted = False
+                        _ReturnedRegion = New Region(_rectanguloActual)
+                    Else
                         _ReturnedRegion.Union(_rectanguloActual)
                     End If
 
@@ -167,13 +170,13 @@ Friend Class frmSuggest
         Me.Opacity = 0
         ' Each step blocks the UI thread; Refresh repaints because messages are not pumped
         ' meanwhile.
-        For dStep = 0 To 1 Step 0.1
+        For dStep = 0 To pBalloon.Opacity Step 0.1
             Me.Opacity = dStep
             Me.Refresh()
             System.Threading.Thread.Sleep(1)
         Next
-        ' Set exactly to 1, since adding 0.1 as Single can stop short of 1.
-        Me.Opacity = 1
+        ' Set exactly to the balloon's opacity, since adding 0.1 as Single can stop short of it.
+        Me.Opacity = pBalloon.Opacity
         Me.Refresh()
     End Sub
 

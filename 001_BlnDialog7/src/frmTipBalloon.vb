@@ -333,8 +333,8 @@ Friend Class frmTipBalloon
             malblButton.Item(i).Tag = i
         Next i
 
-        'CheckBox
-        If chkCheckBox IsNot Nothing Then
+        'CheckBox, when ColocarCheckBox has placed it
+        If Controls.Contains(chkCheckBox) Then
             cont = cont + 1
             ReDim Preserve marrCtlFocus(cont - 1)
             ' For the checkbox, Index is not used by ChangeFocus.
@@ -587,7 +587,7 @@ Friend Class frmTipBalloon
                             Case Balloon.ControlType.Button
                                 pctButtons_Click(mapctButton.Item(marrCtlFocus(i).Index), e)
                         End Select
-                        Exit For
+                        Exit Sub
                     End If
                 Next i
             End If

@@ -41,6 +41,7 @@ Friend Class SkinFileVEditor
                     End If
 
                 End With
+                dlgSkinFile.Dispose()
             End If
         End If
 
