@@ -434,7 +434,7 @@ Public Class Form1
 		Balloon1.IconExclamationSound = BlnDialog7.Balloon.IconSoundsConst.SystemSound
 		Balloon1.IconInformationSound = BlnDialog7.Balloon.IconSoundsConst.SystemSound
 		Balloon1.Message(msText, "System sounds", 0, MessageBalloonIcon.IcoInformation)
-		msText = "This is the system sound for the Information icon."
+		msText = "This is the system sound for the Exclamation icon."
 		Balloon1.Message(msText, "System sounds", 0, MessageBalloonIcon.IcoExclamation)
 		'reset:
 		Balloon1.IconExclamationSound = BlnDialog7.Balloon.IconSoundsConst.None
@@ -588,7 +588,7 @@ Public Class Form1
 		Balloon1.Message(msText, msCaption, MessageBalloonButtons.YesNoCancel, MessageBalloonIcon.IcoExclamation, MessageBalloonDefaultButton.Button2)
 		'reset:
 		Balloon1.BackgroundImage = Nothing
-		Balloon1.ButtonsCaptions = "&Ok;Cancel;&Abort;&Retry;&Ignore;&Yes;&No"
+		Balloon1.ButtonsCaptions = "&Ok;&Cancel;&Abort;&Retry;&Ignore;&Yes;&No"
 	End Sub
 
 	Private Sub Button30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button30.Click

@@ -32,6 +32,7 @@ Public Class frmCustom2
             ' outside the label. For the label at (40,224) sized 186x14, that ring runs from
             ' (39,223) to (226,238).
             e.Graphics.DrawRectangle(redPen, lblOptButton1.Left - 1, lblOptButton1.Top - 1, lblOptButton1.Width + 1, lblOptButton1.Height + 1)
+            redPen.Dispose()
         End If
     End Sub
 
