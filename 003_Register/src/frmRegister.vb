@@ -38,15 +38,15 @@ Public Class frmRegister
         Y2 = Y1
 
         'draw three-d line
-        e.Graphics.DrawLine(New Pen(SystemColors.ControlDark), X1, Y1 - 1, X2, Y2 - 1)
-        e.Graphics.DrawLine(New Pen(SystemColors.ControlLightLight), X1, Y1, X2, Y2)
+        e.Graphics.DrawLine(SystemPens.ControlDark, X1, Y1 - 1, X2, Y2 - 1)
+        e.Graphics.DrawLine(SystemPens.ControlLightLight, X1, Y1, X2, Y2)
 
         ' This follows txtRCode, so moving the textbox moves the second line too.
         Y1 = txtRCode.Top + txtRCode.Height + 8
         Y2 = Y1
         'draw three-d line
-        e.Graphics.DrawLine(New Pen(SystemColors.ControlDark), X1, Y1 - 1, X2, Y2 - 1)
-        e.Graphics.DrawLine(New Pen(SystemColors.ControlLightLight), X1, Y1, X2, Y2)
+        e.Graphics.DrawLine(SystemPens.ControlDark, X1, Y1 - 1, X2, Y2 - 1)
+        e.Graphics.DrawLine(SystemPens.ControlLightLight, X1, Y1, X2, Y2)
 
     End Sub
 
