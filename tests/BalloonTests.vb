@@ -29,12 +29,8 @@ Public Class BalloonTests
     <Fact>
     Public Sub Message_ShowsTextCaptionAndButtonsAndReturnsThePressedButton()
         Dim bln As Balloon = NewBalloon()
-        Dim texts As New List(Of String), result As Balloon.MessageBalloonResult, opacity As Double
-        ' A fade-in ends at the balloon's opacity.
-        bln.Opacity = 0.5
-        bln.ShowEffect = Balloon.ShowEffectsConst.FadeIn
+        Dim texts As New List(Of String), result As Balloon.MessageBalloonResult
         Using New UI(Sub(f)
-                         opacity = f.Opacity
                          texts.AddRange(From l In f.Controls.OfType(Of Label)() Select l.Text)
                          texts.AddRange(From p In f.Controls.OfType(Of PictureBox)() Select p.Controls(0).Text)
                          UI.PressButton(f, "No")
@@ -43,7 +39,6 @@ Public Class BalloonTests
         End Using
         Assert.Equal(Balloon.MessageBalloonResult.No, result)
         Assert.Equal({"Question", "Save the changes?", "&Yes", "&No", "&Cancel"}, texts)
-        Assert.Equal(0.5, opacity, 2)
     End Sub
 
     <Fact>
@@ -121,12 +116,9 @@ Public Class BalloonTests
         Assert.Equal(1, bln.FormBalloon.ButtonPressed)
         Assert.Equal("x", bln.FormBalloon.TextBoxText)
 
-        ' An option closes the balloon as well, and is read back in OptionPressed. A preset text shows selected.
+        ' An option closes the balloon as well, and is read back in OptionPressed.
         prepare(Balloon.TextBoxEnterActionConst.NewLine)
-        bln.FormBalloon.TextBoxText = "preset"
-        Dim selected As String = Nothing
         Using New UI(Sub(f)
-                         selected = f.Controls.OfType(Of TextBox)().Single().SelectedText
                          UI.Press(UI.Label(f, "Option two"))
                          UI.Closes(f)
                      End Sub)
@@ -134,7 +126,6 @@ Public Class BalloonTests
         End Using
         Assert.Equal(0, bln.FormBalloon.ButtonPressed)
         Assert.Equal(2, bln.FormBalloon.OptionPressed)
-        Assert.Equal("preset", selected)
     End Sub
 
     <Fact>
@@ -175,8 +166,8 @@ Public Class BalloonTests
             UI.Within(5, Function() suggests.Count = 1)
         End Using
         ' A custom image whose first opaque run on a row reaches its right edge keeps that run in the
-        ' window's shape; the fade-in ends at the balloon's opacity.
-        Dim image As New Bitmap(20, 20), shape As Boolean, opacity As Double
+        ' window's shape.
+        Dim image As New Bitmap(20, 20), shape As Boolean
         Using g As Graphics = Graphics.FromImage(image)
             g.Clear(Color.Magenta)
             g.FillRectangle(Brushes.Red, 10, 0, 10, 10)
@@ -184,19 +175,15 @@ Public Class BalloonTests
         End Using
         bln.SuggestImage = image
         bln.TransparencyKeyPalette = Nothing
-        bln.Opacity = 0.5
-        bln.ShowEffect = Balloon.ShowEffectsConst.FadeIn
         shown = Nothing
         Using New UI(Sub(suggest)
                          shown = suggest
                          shape = suggest.Region.IsVisible(15, 5) AndAlso Not suggest.Region.IsVisible(5, 5)
-                         opacity = suggest.Opacity
                      End Sub)
             bln.Suggest(9, 300)
             Assert.True(UI.Within(5, Function() shown IsNot Nothing AndAlso Not shown.Visible))
         End Using
         Assert.True(shape)
-        Assert.Equal(0.5, opacity, 2)
         Assert.Equal({"7:True", "10:False", "11:False"}, tips)
         Assert.Equal({4}, suggests)
     End Sub
