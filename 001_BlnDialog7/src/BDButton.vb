@@ -151,8 +151,9 @@ Public Class BDButton
     Private Sub SetSkin(ByRef sSkinPath As String)
         Dim rrResourceReader As Resources.ResourceReader, deRecord As DictionaryEntry
         Try
-            CheckSkin(IO.File.ReadAllBytes(sSkinPath))
-            rrResourceReader = New Resources.ResourceReader(sSkinPath)
+            Dim bSkin() As Byte = IO.File.ReadAllBytes(sSkinPath)
+            CheckSkin(bSkin)
+            rrResourceReader = New Resources.ResourceReader(New IO.MemoryStream(bSkin))
             Dim sVal() As String, recKey
             Dim RecEnum As System.Collections.IDictionaryEnumerator = rrResourceReader.GetEnumerator()
             Do While RecEnum.MoveNext()

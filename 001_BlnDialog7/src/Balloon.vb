@@ -1859,8 +1859,9 @@ Public Class Balloon
         Dim sFntSize As Single
 
         Try
-            CheckSkin(IO.File.ReadAllBytes(sSkinPath))
-            rrReader = New ResourceReader(sSkinPath)
+            Dim bSkin() As Byte = IO.File.ReadAllBytes(sSkinPath)
+            CheckSkin(bSkin)
+            rrReader = New ResourceReader(New IO.MemoryStream(bSkin))
 
             For Each drCol In rrReader
                 Select Case drCol.Key
