@@ -9,17 +9,17 @@ Imports System.Windows.Forms.Design
 Friend Class AboutVEditor
     Inherits UITypeEditor
 
-    Private medsvrAStyle As IWindowsFormsEditorService
+    Private medsvrAbout As IWindowsFormsEditorService
 
     Public Overloads Overrides Function EditValue(ByVal context As ITypeDescriptorContext, _
             ByVal provider As IServiceProvider, _
             ByVal value As Object) As Object
         If Not (context Is Nothing) AndAlso Not (context.Instance Is Nothing) AndAlso Not (provider Is Nothing) Then
             'Get edit service
-            medsvrAStyle = CType(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
+            medsvrAbout = CType(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
 
             ' The form opens only when the grid provides an editor service.
-            If Not (medsvrAStyle Is Nothing) Then
+            If Not (medsvrAbout Is Nothing) Then
                 'Shows the trial Information form 
                 Dim ftrialinfo As New frmTrialInfo(True)
                 ftrialinfo.ShowDialog()
@@ -37,8 +37,8 @@ Friend Class AboutVEditor
     End Function
 
     Private Sub ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
-        If Not (medsvrAStyle Is Nothing) Then
-            medsvrAStyle.CloseDropDown()
+        If Not (medsvrAbout Is Nothing) Then
+            medsvrAbout.CloseDropDown()
         End If
     End Sub
 

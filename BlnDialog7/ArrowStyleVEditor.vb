@@ -22,7 +22,7 @@ Friend Class ArrowStyleVEditor
         'on the event being handled in the user control
 
         Dim voAStyleEditorCtrl As ArrowStyleVEditorCtrl
-        Dim llArrowStye As Balloon.ArrowStyleConst
+        Dim llArrowStyle As Balloon.ArrowStyleConst
 
         If Not (context Is Nothing) AndAlso Not (context.Instance Is Nothing) AndAlso Not (provider Is Nothing) Then
 
@@ -45,18 +45,18 @@ Friend Class ArrowStyleVEditor
                 ' final pick here: 0, 1 and 2 map to MSAgent, MSOffice and MSWindowsXP.
                 Select Case voAStyleEditorCtrl.miEditorValue
                     Case 0
-                        llArrowStye = Balloon.ArrowStyleConst.MSAgent
+                        llArrowStyle = Balloon.ArrowStyleConst.MSAgent
                     Case 1
-                        llArrowStye = Balloon.ArrowStyleConst.MSOffice
+                        llArrowStyle = Balloon.ArrowStyleConst.MSOffice
                     Case 2
-                        llArrowStye = Balloon.ArrowStyleConst.MSWindowsXP
+                        llArrowStyle = Balloon.ArrowStyleConst.MSWindowsXP
                 End Select
                 RemoveHandler voAStyleEditorCtrl.ValueChanged, AddressOf Me.ValueChanged
                 voAStyleEditorCtrl.Dispose()
             End If
 
         End If
-        Return llArrowStye
+        Return llArrowStyle
     End Function
 
     ''' <summary>

@@ -122,11 +122,11 @@ Public Class BDButton
 
             msButtonText = Nothing
             Me.FocusFrameColor = Color.Gray
-            Me.ButtonImage = myResources.GetObject("Button")
+            Me.ButtonImage = myResources.GetObject(RESB_BUTTON)
             mbDrawFocus = True
             Me.Font = New Font("Verdana", 8.25)
             Me.ForeColor = Color.Black
-            Me.TransparencyKeyPalette = myResources.GetObject("TranspPalette")
+            Me.TransparencyKeyPalette = myResources.GetObject(RESB_TRANSPPALETTE)
 
             myResources.ReleaseAllResources()
         Catch ex As Exception
@@ -192,7 +192,7 @@ Public Class BDButton
             mbitmapButtonImage = image
             ' Four state frames are stacked vertically: a 100x128 image gives 100x32 frames. The
             ' image must not be Nothing.
-            miBtnHeight = CInt(mbitmapButtonImage.Height / 4)
+            miBtnHeight = CInt(mbitmapButtonImage.Height / CANT_BUT_STATES)
             miBtnWidth = mbitmapButtonImage.Width
             Me.Invalidate()
             ' Set after both fields, because Resize forces the size back to them.
@@ -335,7 +335,7 @@ Public Class BDButton
             End If
         End If
         If mbDrawFocus And mbButtonConFoco And Not mlblButton Is Nothing Then
-            e.Graphics.DrawRectangle(mPenFocus, CInt(mLabelPos.X) - 1, mLabelPos.Y - 1, mlblButton.Width, mlblButton.Height + 1)
+            e.Graphics.DrawRectangle(mPenFocus, mLabelPos.X - 1, mLabelPos.Y - 1, mlblButton.Width, mlblButton.Height + 1)
         End If
     End Sub
 
@@ -386,8 +386,7 @@ Public Class BDButton
     End Sub
 
     Private Sub BDButton_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        ' 13 is Keys.Enter.
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             RaiseEvent Click(sender, e)
             Exit Sub
         End If

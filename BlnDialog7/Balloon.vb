@@ -1101,12 +1101,12 @@ Public Class Balloon
     ''' <summary><para>Launch a Custom Balloon Dialog without character.</para></summary>
     ''' <param name="Form">The owner Form of the balloon.</param>
     ''' <param name="Dialog">The modality of the balloon: True for modal balloon, False for modeless.</param>
-    ''' <param name="ArroyPoint">The coordinates of the arrow point.</param>
+    ''' <param name="ArrowPoint">The coordinates of the arrow point.</param>
     ''' <remarks>
     ''' <example><code language="Visual Basic">' Launchs a modal Custom Balloon Dialog balloon
     '''Balloon1.BalloonIt(Me,True, New Point(Control1.Location)</code></example>
     ''' </remarks>
-    Public Overloads Sub BalloonIt(ByVal Form As System.Windows.Forms.Form, ByVal Dialog As Boolean, ByVal ArroyPoint As System.Drawing.Point)
+    Public Overloads Sub BalloonIt(ByVal Form As System.Windows.Forms.Form, ByVal Dialog As Boolean, ByVal ArrowPoint As System.Drawing.Point)
         Try
             If miVisibleBalloon > 0 Then Exit Sub
             If miVisibleBalloon < 0 Then mfrmBalloon.Close()
@@ -1115,7 +1115,7 @@ Public Class Balloon
             mfrmBalloon = Form
             With mfrmBalloon
                 .pBalloon = Me
-                .InicializarBase(Form.Size, Dialog, Nothing, ArroyPoint)
+                .InicializarBase(Form.Size, Dialog, Nothing, ArrowPoint)
             End With
         Catch exbln As Exception
             Throw New BalloonDialogException(exbln.Message, exbln.InnerException)
@@ -1275,7 +1275,6 @@ Public Class Balloon
     ''' </remarks>
     Public Sub ShowQuickNotification(ByVal text As String, ByVal caption As String, ByVal icon As MessageBalloonIcon, ByVal arrowpoint As System.Drawing.Point)
         Dim currentIconSize As IconSizeConst
-        mNotiBalloon = Nothing
         mNotiBalloon = New BlnDialog7.NotificationBalloon
         currentIconSize = Me.IconSize
         mNotiBalloon.ID = -1
@@ -1306,7 +1305,6 @@ Public Class Balloon
     Public Sub ShowQuickNotification(ByVal text As String, Optional ByVal caption As String = Nothing, Optional ByVal icon As MessageBalloonIcon = 0, Optional ByVal x As Integer = 0, Optional ByVal y As Integer = 0) _
         Implements IBalloonCOMIncoming.ShowQuickNotification
         Dim currentIconSize As IconSizeConst
-        mNotiBalloon = Nothing
         mNotiBalloon = New BlnDialog7.NotificationBalloon
         currentIconSize = Me.IconSize
         mNotiBalloon.ID = -1
@@ -1748,15 +1746,15 @@ Public Class Balloon
             miFocusOBtnFrameStyle = FocusOBtnFrameStyleConst.MSOffice
             '' We use the arrow direction to stade the animation
             miArrowPos = ArrowPosition.Automatic
-            mbitmapButtonImage = CType(gResMan.GetObject("Button"), System.Drawing.Bitmap)
-            mbitmapOptButtonImage = CType(gResMan.GetObject("OptButton"), System.Drawing.Bitmap)
-            mbitmapCloseButtonImage = CType(gResMan.GetObject("CloseButton"), System.Drawing.Bitmap)
-            mbitmapSuggestImage = CType(gResMan.GetObject("Suggest"), Bitmap)
+            mbitmapButtonImage = CType(gResMan.GetObject(RESB_BUTTON), System.Drawing.Bitmap)
+            mbitmapOptButtonImage = CType(gResMan.GetObject(RESB_OPTBUTTON), System.Drawing.Bitmap)
+            mbitmapCloseButtonImage = CType(gResMan.GetObject(RESB_CLOSEBUTTON), System.Drawing.Bitmap)
+            mbitmapSuggestImage = CType(gResMan.GetObject(RESB_SUGGEST), Bitmap)
             mbitmapBGroundImage = Nothing
             mbitmapCustomIcon = Nothing
             mbitmapCustomSysIcon = Nothing
             mbDrawFocus = True
-            msBtnCaptions = gResMan.GetString("ButtonCaptions")
+            msBtnCaptions = gResMan.GetString(RESS_BTMCAPTIONS)
             mfontFont = New System.Drawing.Font("Verdana", 8.25F)
             mcolorForeColor = System.Drawing.Color.Black
             miOffsetX = 0
@@ -1788,7 +1786,7 @@ Public Class Balloon
             miCharPitch = 0
             miCharSpeed = 0
             mbStopAniOnClose = True
-            TransparencyKeyPalette = CType(gResMan.GetObject("TranspPalette"), System.Drawing.Bitmap)
+            TransparencyKeyPalette = CType(gResMan.GetObject(RESB_TRANSPPALETTE), System.Drawing.Bitmap)
         Catch exbln As Exception
             Throw New BalloonDialogException(exbln.Message, exbln.InnerException)
         End Try
@@ -1846,7 +1844,7 @@ Public Class Balloon
 
 #End Region
 
-#Region "Set Skin Skin Values"
+#Region "Set Skin Values"
 
     ''' <summary><para>Sets the form's properties to those set by the specified skin file.</para></summary>
     ''' <param name="sSkinPath">String. Could it be the path where is the skin or the skin file itself.</param>
@@ -2010,7 +2008,7 @@ Public Class Balloon
 
 #Region "Form Balloon Dialog"
 
-    Friend Sub RaiseFrmBlnTexBoxKeyPress(ByVal ID As Integer, ByVal KeyChar As String)
+    Friend Sub RaiseFrmBlnTextBoxKeyPress(ByVal ID As Integer, ByVal KeyChar As String)
 
         Dim Permit As New System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityPermissionFlag.UnmanagedCode)
         Permit.Assert()
@@ -2037,7 +2035,7 @@ Public Class Balloon
         'We'll check if windows supports layered windows
         Dim objLayeredWinCheck As System.Version = System.Windows.Forms.OSFeature.Feature.GetVersionPresent(System.Windows.Forms.OSFeature.LayeredWindows)
 
-        gbLayeresWin = (Not objLayeredWinCheck Is Nothing)
+        gbLayeredWin = (Not objLayeredWinCheck Is Nothing)
     End Sub
 
 #End Region

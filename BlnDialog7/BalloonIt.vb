@@ -42,13 +42,13 @@ Public Class BalloonIt
 
     ''' <summary>
     ''' Entry point once pBalloon is assigned. It copies the settings, sizes the balloon, makes the
-    ''' window topmost, starts speech, places the window and shows it. An empty ArroyPoint,
+    ''' window topmost, starts speech, places the window and shows it. An empty ArrowPoint,
     ''' including 0,0, means placement beside the character.
     ''' </summary>
     Public Sub InicializarBase(ByVal Size As Size, _
                                ByVal Dialog As Boolean, _
                                ByVal TextToSpeak As String, _
-                               ByVal ArroyPoint As Point)
+                               ByVal ArrowPoint As Point)
 
         Me.BackColor = pBalloon.BackColor
         Me.Opacity = pBalloon.Opacity
@@ -68,10 +68,10 @@ Public Class BalloonIt
         ' Speech starts before placement and showing, and SpeakText swallows any failure.
         SpeakText(Nothing, TextToSpeak, pBalloon.CharPitch, pBalloon.CharSpeed)
 
-        If ArroyPoint.IsEmpty Then
+        If ArrowPoint.IsEmpty Then
             Me.MoveToAgent()
         Else
-            Me.MoveToPoint(ArroyPoint)
+            Me.MoveToPoint(ArrowPoint)
         End If
         ShowMe(Dialog)
 
@@ -81,10 +81,10 @@ Public Class BalloonIt
 
         ' On layered windows with no effect, the window is shown and painted once at opacity 0,
         ' then hidden and given its real opacity before Show or ShowDialog.
-        If gbLayeresWin Then
+        If gbLayeredWin Then
             If pBalloon.ShowEffect = Balloon.ShowEffectsConst.None Then
                 Me.Opacity = 0
-                ShowWindow(Me.Handle.ToInt32, 4)
+                ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
                 Me.Refresh()
                 Me.Visible = False
                 Me.Opacity = pBalloon.Opacity
@@ -137,21 +137,21 @@ Public Class BalloonIt
                     ' symmetric spike with its tip on the arrow X and a base from 5 left to 6
                     ' right of it.
                     Case Balloon.ArrowStyleConst.MSAgent
-                        regionPoints(1) = New Point(17 + iArrowX - 5, 17)
-                        regionPoints(2) = New Point(17 + iArrowX, 0)
-                        regionPoints(3) = New Point(17 + iArrowX + 5 + 1, 17)
+                        regionPoints(1) = New Point(ARR_MGN + iArrowX - VERTEX_W, ARR_MGN)
+                        regionPoints(2) = New Point(ARR_MGN + iArrowX, 0)
+                        regionPoints(3) = New Point(ARR_MGN + iArrowX + VERTEX_W + 1, ARR_MGN)
 
                     ' Office and XP arrows are right-angled: one edge stands straight at the arrow
                     ' X and the base runs ARR_WIDE or ARR_WIDE_XP to the right.
                     Case Balloon.ArrowStyleConst.MSOffice
-                        regionPoints(1) = New Point(17 + iArrowX, 17)
-                        regionPoints(2) = New Point(17 + iArrowX, 0)
-                        regionPoints(3) = New Point(17 + iArrowX + ARR_WIDE, 17)
+                        regionPoints(1) = New Point(ARR_MGN + iArrowX, ARR_MGN)
+                        regionPoints(2) = New Point(ARR_MGN + iArrowX, 0)
+                        regionPoints(3) = New Point(ARR_MGN + iArrowX + ARR_WIDE, ARR_MGN)
 
                     Case Balloon.ArrowStyleConst.MSWindowsXP
-                        regionPoints(1) = New Point(17 + iArrowX, 17)
-                        regionPoints(2) = New Point(17 + iArrowX, 0)
-                        regionPoints(3) = New Point(17 + iArrowX + ARR_WIDE_XP, 17)
+                        regionPoints(1) = New Point(ARR_MGN + iArrowX, ARR_MGN)
+                        regionPoints(2) = New Point(ARR_MGN + iArrowX, 0)
+                        regionPoints(3) = New Point(ARR_MGN + iArrowX + ARR_WIDE_XP, ARR_MGN)
 
                 End Select
 
@@ -160,21 +160,21 @@ Public Class BalloonIt
                 Select Case ArrowStyle
 
                     Case Balloon.ArrowStyleConst.MSAgent
-                        regionPoints(1) = New Point(17 + iArrowX - 5, 17)
-                        regionPoints(2) = New Point(17 + iArrowX, 0)
-                        regionPoints(3) = New Point(17 + iArrowX + 5 + 1, 17)
+                        regionPoints(1) = New Point(ARR_MGN + iArrowX - VERTEX_W, ARR_MGN)
+                        regionPoints(2) = New Point(ARR_MGN + iArrowX, 0)
+                        regionPoints(3) = New Point(ARR_MGN + iArrowX + VERTEX_W + 1, ARR_MGN)
 
                     ' For UpRight the Office tip sits ARR_WIDE right of the arrow X, while the XP
                     ' and Agent tips sit on it. The XP base runs to the left.
                     Case Balloon.ArrowStyleConst.MSOffice
-                        regionPoints(1) = New Point(17 + iArrowX, 17)
-                        regionPoints(2) = New Point(17 + iArrowX + ARR_WIDE, 0)
-                        regionPoints(3) = New Point(17 + iArrowX + ARR_WIDE, 17)
+                        regionPoints(1) = New Point(ARR_MGN + iArrowX, ARR_MGN)
+                        regionPoints(2) = New Point(ARR_MGN + iArrowX + ARR_WIDE, 0)
+                        regionPoints(3) = New Point(ARR_MGN + iArrowX + ARR_WIDE, ARR_MGN)
 
                     Case Balloon.ArrowStyleConst.MSWindowsXP
-                        regionPoints(1) = New Point(17 + iArrowX - ARR_WIDE_XP, 17)
-                        regionPoints(2) = New Point(17 + iArrowX, 0)
-                        regionPoints(3) = New Point(17 + iArrowX, 17)
+                        regionPoints(1) = New Point(ARR_MGN + iArrowX - ARR_WIDE_XP, ARR_MGN)
+                        regionPoints(2) = New Point(ARR_MGN + iArrowX, 0)
+                        regionPoints(3) = New Point(ARR_MGN + iArrowX, ARR_MGN)
 
                 End Select
 
@@ -182,9 +182,9 @@ Public Class BalloonIt
             ' That gives zero-length edges and no spike. The other helpers do the same with a
             ' point on their own edge.
             Case Else
-                regionPoints(1) = New Point(17 + iW + 0, 17)
-                regionPoints(2) = New Point(17 + iW + 0, 17)
-                regionPoints(3) = New Point(17 + iW + 0, 17)
+                regionPoints(1) = New Point(ARR_MGN + iW + 0, ARR_MGN)
+                regionPoints(2) = New Point(ARR_MGN + iW + 0, ARR_MGN)
+                regionPoints(3) = New Point(ARR_MGN + iW + 0, ARR_MGN)
 
         End Select
 
@@ -201,19 +201,19 @@ Public Class BalloonIt
                     ' Down arrows put their base on the body's bottom edge at 22 + iH + 5 and the
                     ' tip 17 below it.
                     Case Balloon.ArrowStyleConst.MSAgent
-                        regionPoints(25) = New Point(17 + iArrowX + 5 + 1, 22 + iH + 5)
-                        regionPoints(26) = New Point(17 + iArrowX, 22 + iH + 5 + 17)
-                        regionPoints(27) = New Point(17 + iArrowX - 5, 22 + iH + 5)
+                        regionPoints(25) = New Point(ARR_MGN + iArrowX + VERTEX_W + 1, 22 + iH + 5)
+                        regionPoints(26) = New Point(ARR_MGN + iArrowX, 22 + iH + 5 + ARR_MGN)
+                        regionPoints(27) = New Point(ARR_MGN + iArrowX - VERTEX_W, 22 + iH + 5)
 
                     Case Balloon.ArrowStyleConst.MSOffice
-                        regionPoints(25) = New Point(17 + iArrowX + ARR_WIDE, 22 + iH + 5)
-                        regionPoints(26) = New Point(17 + iArrowX, 22 + iH + 5 + 17)
-                        regionPoints(27) = New Point(17 + iArrowX, 22 + iH + 5)
+                        regionPoints(25) = New Point(ARR_MGN + iArrowX + ARR_WIDE, 22 + iH + 5)
+                        regionPoints(26) = New Point(ARR_MGN + iArrowX, 22 + iH + 5 + ARR_MGN)
+                        regionPoints(27) = New Point(ARR_MGN + iArrowX, 22 + iH + 5)
 
                     Case Balloon.ArrowStyleConst.MSWindowsXP
-                        regionPoints(25) = New Point(17 + iArrowX + ARR_WIDE_XP, 22 + iH + 5)
-                        regionPoints(26) = New Point(17 + iArrowX, 22 + iH + 5 + 17)
-                        regionPoints(27) = New Point(17 + iArrowX, 22 + iH + 5)
+                        regionPoints(25) = New Point(ARR_MGN + iArrowX + ARR_WIDE_XP, 22 + iH + 5)
+                        regionPoints(26) = New Point(ARR_MGN + iArrowX, 22 + iH + 5 + ARR_MGN)
+                        regionPoints(27) = New Point(ARR_MGN + iArrowX, 22 + iH + 5)
 
                 End Select
 
@@ -222,19 +222,19 @@ Public Class BalloonIt
                 Select Case ArrowStyle
 
                     Case Balloon.ArrowStyleConst.MSAgent
-                        regionPoints(25) = New Point(17 + iArrowX + 5 + 1, 22 + iH + 5)
-                        regionPoints(26) = New Point(17 + iArrowX, 22 + iH + 5 + 17)
-                        regionPoints(27) = New Point(17 + iArrowX - 5, 22 + iH + 5)
+                        regionPoints(25) = New Point(ARR_MGN + iArrowX + VERTEX_W + 1, 22 + iH + 5)
+                        regionPoints(26) = New Point(ARR_MGN + iArrowX, 22 + iH + 5 + ARR_MGN)
+                        regionPoints(27) = New Point(ARR_MGN + iArrowX - VERTEX_W, 22 + iH + 5)
 
                     Case Balloon.ArrowStyleConst.MSOffice
-                        regionPoints(25) = New Point(17 + iArrowX + ARR_WIDE, 22 + iH + 5)
-                        regionPoints(26) = New Point(17 + iArrowX + ARR_WIDE, 22 + iH + 5 + 17)
-                        regionPoints(27) = New Point(17 + iArrowX, 22 + iH + 5)
+                        regionPoints(25) = New Point(ARR_MGN + iArrowX + ARR_WIDE, 22 + iH + 5)
+                        regionPoints(26) = New Point(ARR_MGN + iArrowX + ARR_WIDE, 22 + iH + 5 + ARR_MGN)
+                        regionPoints(27) = New Point(ARR_MGN + iArrowX, 22 + iH + 5)
 
                     Case Balloon.ArrowStyleConst.MSWindowsXP
-                        regionPoints(25) = New Point(17 + iArrowX, 22 + iH + 5)
-                        regionPoints(26) = New Point(17 + iArrowX, 22 + iH + 5 + 17)
-                        regionPoints(27) = New Point(17 + iArrowX - ARR_WIDE_XP, 22 + iH + 5)
+                        regionPoints(25) = New Point(ARR_MGN + iArrowX, 22 + iH + 5)
+                        regionPoints(26) = New Point(ARR_MGN + iArrowX, 22 + iH + 5 + ARR_MGN)
+                        regionPoints(27) = New Point(ARR_MGN + iArrowX - ARR_WIDE_XP, 22 + iH + 5)
 
                 End Select
 
@@ -256,26 +256,26 @@ Public Class BalloonIt
 
                 Case Balloon.ArrowStyleConst.MSAgent
                     ' Left arrow tip touches x 0. Arrow Y is measured from the body top at y 17.
-                    regionPoints(37) = New Point(17, 17 + iArrowY + 5)
-                    regionPoints(38) = New Point(17 - 17, 17 + iArrowY)
-                    regionPoints(39) = New Point(17, 17 + iArrowY - 5 - 1)
+                    regionPoints(37) = New Point(ARR_MGN, ARR_MGN + iArrowY + VERTEX_W)
+                    regionPoints(38) = New Point(0, ARR_MGN + iArrowY)
+                    regionPoints(39) = New Point(ARR_MGN, ARR_MGN + iArrowY - VERTEX_W - 1)
 
                 Case Balloon.ArrowStyleConst.MSOffice
-                    regionPoints(37) = New Point(17, 17 + iArrowY + ARR_WIDE)
-                    regionPoints(38) = New Point(17 - 17, 17 + iArrowY)
-                    regionPoints(39) = New Point(17, 17 + iArrowY)
+                    regionPoints(37) = New Point(ARR_MGN, ARR_MGN + iArrowY + ARR_WIDE)
+                    regionPoints(38) = New Point(0, ARR_MGN + iArrowY)
+                    regionPoints(39) = New Point(ARR_MGN, ARR_MGN + iArrowY)
 
                 Case Balloon.ArrowStyleConst.MSWindowsXP
-                    regionPoints(37) = New Point(17, 17 + iArrowY + ARR_WIDE_XP)
-                    regionPoints(38) = New Point(17 - 17, 17 + iArrowY)
-                    regionPoints(39) = New Point(17, 17 + iArrowY)
+                    regionPoints(37) = New Point(ARR_MGN, ARR_MGN + iArrowY + ARR_WIDE_XP)
+                    regionPoints(38) = New Point(0, ARR_MGN + iArrowY)
+                    regionPoints(39) = New Point(ARR_MGN, ARR_MGN + iArrowY)
 
             End Select
 
         Else
-            regionPoints(37) = New Point(17, 22)
-            regionPoints(38) = New Point(17, 22)
-            regionPoints(39) = New Point(17, 22)
+            regionPoints(37) = New Point(ARR_MGN, 22)
+            regionPoints(38) = New Point(ARR_MGN, 22)
+            regionPoints(39) = New Point(ARR_MGN, 22)
         End If
 
     End Sub
@@ -289,19 +289,19 @@ Public Class BalloonIt
                 Case Balloon.ArrowStyleConst.MSAgent
                     ' Right arrow tip lies 17 past the body edge, which is the form's right edge
                     ' when the form has the Size given to InicializarBase.
-                    regionPoints(13) = New Point(22 + iW + 5, 17 + iArrowY - 5 - 1)
-                    regionPoints(14) = New Point(22 + iW + 5 + 17, 17 + iArrowY)
-                    regionPoints(15) = New Point(22 + iW + 5, 17 + iArrowY + 5)
+                    regionPoints(13) = New Point(22 + iW + 5, ARR_MGN + iArrowY - VERTEX_W - 1)
+                    regionPoints(14) = New Point(22 + iW + 5 + ARR_MGN, ARR_MGN + iArrowY)
+                    regionPoints(15) = New Point(22 + iW + 5, ARR_MGN + iArrowY + VERTEX_W)
 
                 Case Balloon.ArrowStyleConst.MSOffice
-                    regionPoints(13) = New Point(22 + iW + 5, 17 + iArrowY)
-                    regionPoints(14) = New Point(22 + iW + 5 + 17, 17 + iArrowY)
-                    regionPoints(15) = New Point(22 + iW + 5, 17 + iArrowY + ARR_WIDE)
+                    regionPoints(13) = New Point(22 + iW + 5, ARR_MGN + iArrowY)
+                    regionPoints(14) = New Point(22 + iW + 5 + ARR_MGN, ARR_MGN + iArrowY)
+                    regionPoints(15) = New Point(22 + iW + 5, ARR_MGN + iArrowY + ARR_WIDE)
 
                 Case Balloon.ArrowStyleConst.MSWindowsXP
-                    regionPoints(13) = New Point(22 + iW + 5, 17 + iArrowY)
-                    regionPoints(14) = New Point(22 + iW + 5 + 17, 17 + iArrowY)
-                    regionPoints(15) = New Point(22 + iW + 5, 17 + iArrowY + ARR_WIDE_XP)
+                    regionPoints(13) = New Point(22 + iW + 5, ARR_MGN + iArrowY)
+                    regionPoints(14) = New Point(22 + iW + 5 + ARR_MGN, ARR_MGN + iArrowY)
+                    regionPoints(15) = New Point(22 + iW + 5, ARR_MGN + iArrowY + ARR_WIDE_XP)
 
             End Select
 
@@ -334,11 +334,11 @@ Public Class BalloonIt
         ' becomes 156. The body then spans x 17 to 183 and y 17 to 83, and an arrow tip reaches x
         ' 0, x 200, y 0 or y 100, exactly the form edge.
         iW += 2
-        ptPoints(0) = New Point(22, 17)
+        ptPoints(0) = New Point(22, ARR_MGN)
 
         CreateUpArrowRegion(ptPoints, ArrowPos, iArrowX, iArrowY, iW, iH, ArrowStyle)
 
-        ptPoints(4) = New Point(22 + iW + 0, 17)
+        ptPoints(4) = New Point(22 + iW + 0, ARR_MGN)
         ptPoints(5) = New Point(22 + iW + 0, 18)
         ptPoints(6) = New Point(22 + iW + 2, 18)
         ptPoints(7) = New Point(22 + iW + 2, 19)
@@ -351,7 +351,7 @@ Public Class BalloonIt
         CreateRightArrowRegion(ptPoints, ArrowPos, iArrowX, iArrowY, iW, iH, ArrowStyle)
 
         ptPoints(16) = New Point(22 + iW + 5, 22 + iH + 0)
-        ptPoints(17) = New Point(22 + iW + 4, 22 + iH + 0)
+        ptPoints(ARR_MGN) = New Point(22 + iW + 4, 22 + iH + 0)
         ptPoints(18) = New Point(22 + iW + 4, 22 + iH + 2)
         ptPoints(19) = New Point(22 + iW + 3, 22 + iH + 2)
         ptPoints(20) = New Point(22 + iW + 3, 22 + iH + 3)
@@ -370,11 +370,11 @@ Public Class BalloonIt
         ptPoints(33) = New Point(19, 22 + iH + 2)
         ptPoints(34) = New Point(18, 22 + iH + 2)
         ptPoints(35) = New Point(18, 22 + iH + 0)
-        ptPoints(36) = New Point(17, 22 + iH + 0)
+        ptPoints(36) = New Point(ARR_MGN, 22 + iH + 0)
 
         CreateLeftArrowRegion(ptPoints, ArrowPos, iArrowX, iArrowY, iW, iH, ArrowStyle)
 
-        ptPoints(40) = New Point(17, 22)
+        ptPoints(40) = New Point(ARR_MGN, 22)
         ptPoints(41) = New Point(18, 22)
         ptPoints(42) = New Point(18, 20)
         ptPoints(43) = New Point(19, 20)
@@ -382,12 +382,12 @@ Public Class BalloonIt
         ptPoints(45) = New Point(20, 19)
         ptPoints(46) = New Point(20, 18)
         ptPoints(47) = New Point(22, 18)
-        ptPoints(48) = New Point(22, 17)
+        ptPoints(48) = New Point(22, ARR_MGN)
 
         ' Every point is typed as a line segment, so the outline is a polygon of straight edges.
         ' The same path is both the window Region and the border stroked in Paint.
         For I = 0 To 48
-            bytePoints(I) = 1
+            bytePoints(I) = Drawing2D.PathPointType.Line
         Next I
         ' Kept in mregionPath because DrawBalloonBorder strokes this same outline on every paint.
         mregionPath = New System.Drawing.Drawing2D.GraphicsPath(ptPoints, bytePoints)
@@ -414,8 +414,8 @@ Public Class BalloonIt
         iW = Me.Width - ARR_WIDE - 34 - 1
         iH = Me.Height - ARR_WIDE - 34 - 1
 
-        ptPoints(0) = New Point(22, 17)
-        ptPoints(1) = New Point(22 + iW + 0, 17)
+        ptPoints(0) = New Point(22, ARR_MGN)
+        ptPoints(1) = New Point(22 + iW + 0, ARR_MGN)
         ptPoints(2) = New Point(22 + iW + 0, 18)
         ptPoints(3) = New Point(22 + iW + 2, 18)
         ptPoints(4) = New Point(22 + iW + 2, 19)
@@ -432,7 +432,7 @@ Public Class BalloonIt
         ptPoints(14) = New Point(22 + iW + 3, 22 + iH + 3)
         ptPoints(15) = New Point(22 + iW + 2, 22 + iH + 3)
         ptPoints(16) = New Point(22 + iW + 2, 22 + iH + 4)
-        ptPoints(17) = New Point(22 + iW + 0, 22 + iH + 4)
+        ptPoints(ARR_MGN) = New Point(22 + iW + 0, 22 + iH + 4)
         ptPoints(18) = New Point(22 + iW + 0, 22 + iH + 5)
 
         ptPoints(19) = New Point(22, 22 + iH + 5)
@@ -443,9 +443,9 @@ Public Class BalloonIt
         ptPoints(24) = New Point(19, 22 + iH + 2)
         ptPoints(25) = New Point(18, 22 + iH + 2)
         ptPoints(26) = New Point(18, 22 + iH + 0)
-        ptPoints(27) = New Point(17, 22 + iH + 0)
+        ptPoints(27) = New Point(ARR_MGN, 22 + iH + 0)
 
-        ptPoints(28) = New Point(17, 22)
+        ptPoints(28) = New Point(ARR_MGN, 22)
         ptPoints(29) = New Point(18, 22)
         ptPoints(30) = New Point(18, 20)
         ptPoints(31) = New Point(19, 20)
@@ -453,11 +453,11 @@ Public Class BalloonIt
         ptPoints(33) = New Point(20, 19)
         ptPoints(34) = New Point(20, 18)
         ptPoints(35) = New Point(22, 18)
-        ptPoints(36) = New Point(22, 17)
+        ptPoints(36) = New Point(22, ARR_MGN)
 
 
         For I = 0 To 36
-            bytePoints(I) = 1
+            bytePoints(I) = Drawing2D.PathPointType.Line
         Next I
 
         mpath = New System.Drawing.Drawing2D.GraphicsPath(ptPoints, bytePoints)
@@ -570,11 +570,11 @@ Public Class BalloonIt
             If (iTop - iDstY) < 0 Then
                 ' -17 lets the unused top arrow band go off screen so the body starts at y 0. This
                 ' overrides the choice just made.
-                iJ = -17
+                iJ = -ARR_MGN
             End If
 
             '* a la derecha o izquierda de personaje
-            If (iLft + iWdth + iW + iDstX - 17) > iScW Then
+            If (iLft + iWdth + iW + iDstX - ARR_MGN) > iScW Then
                 iO = iLft - iW - iDstX
                 pBalloon.ArrowPos = Balloon.ArrowPosition.Right
             Else
@@ -602,7 +602,7 @@ Public Class BalloonIt
             If iArrowX < iIgnoreH Then
 
                 '' evita que se salga por la izq
-                iO = -17
+                iO = -ARR_MGN
                 ' With the window at -17, the body starts at screen x 0 and the tip still lands on
                 ' iArrowX, until the 60-pixel floor moves it right.
                 pBalloon.miArrowX = iArrowX - iO - ARR_WIDE_XP
@@ -646,12 +646,12 @@ Public Class BalloonIt
     End Sub
 
     ''' <summary>
-    ''' Places the balloon so its arrow tip lands exactly on ArroyPoint. It starts from
+    ''' Places the balloon so its arrow tip lands exactly on ArrowPoint. It starts from
     ''' pBalloon.NotiOrientation and switches to a mirrored orientation whenever the body would
     ''' leave the primary screen. The region is always built in the MSWindowsXP arrow style,
     ''' whatever pBalloon.ArrowStyle holds.
     ''' </summary>
-    Private Sub MoveToPoint(ByVal ArroyPoint As Point)
+    Private Sub MoveToPoint(ByVal ArrowPoint As Point)
 
         Dim iX, iY, iLft, iTop, iH, iW, iScW, iScH, iDstX, iDstY As Integer
         Dim lOrient As Balloon.NotiOrientationConst
@@ -678,16 +678,16 @@ Public Class BalloonIt
                     pBalloon.ArrowPos = Balloon.ArrowPosition.UpRight
                     ' The tip lands on the point. With width 200 (iLft 166) and point 500,300, iX
                     ' is 332, miArrowX is 151 and the tip is at 332 + 17 + 151 = 500.
-                    iX = ArroyPoint.X - iLft + 15 - 17
-                    iY = ArroyPoint.Y
-                    pBalloon.miArrowX = (17 + iLft - 17 - 15)
+                    iX = ArrowPoint.X - iLft + 15 - ARR_MGN
+                    iY = ArrowPoint.Y
+                    pBalloon.miArrowX = (ARR_MGN + iLft - ARR_MGN - 15)
 
                     Select Case True
-                        Case ((iX + 17 < 0) And (ArroyPoint.Y + iTop + 17 > iScH))
+                        Case ((iX + ARR_MGN < 0) And (ArrowPoint.Y + iTop + ARR_MGN > iScH))
                             lOrient = Balloon.NotiOrientationConst.UpRight
-                        Case (iX + 17 < 0)
+                        Case (iX + ARR_MGN < 0)
                             lOrient = Balloon.NotiOrientationConst.DownRight
-                        Case (ArroyPoint.Y + iTop + 17 <= iScH)
+                        Case (ArrowPoint.Y + iTop + ARR_MGN <= iScH)
                             Exit Do
                         Case Else
                             lOrient = Balloon.NotiOrientationConst.UpLeft
@@ -695,17 +695,17 @@ Public Class BalloonIt
 
                 Case Balloon.NotiOrientationConst.UpLeft
                     pBalloon.ArrowPos = Balloon.ArrowPosition.DownRight
-                    iX = ArroyPoint.X - iLft + 15 - 17
-                    ' Puts the window bottom, where the down arrow's tip is, on ArroyPoint.Y.
-                    iY = ArroyPoint.Y - 17 - (iH - 17)
-                    pBalloon.miArrowX = (17 + iLft - 17 - 15)
+                    iX = ArrowPoint.X - iLft + 15 - ARR_MGN
+                    ' Puts the window bottom, where the down arrow's tip is, on ArrowPoint.Y.
+                    iY = ArrowPoint.Y - ARR_MGN - (iH - ARR_MGN)
+                    pBalloon.miArrowX = (ARR_MGN + iLft - ARR_MGN - 15)
 
                     Select Case True
-                        Case (((iX + 17) < 0) And ((ArroyPoint.Y - iTop - 17) < 0))
+                        Case (((iX + ARR_MGN) < 0) And ((ArrowPoint.Y - iTop - ARR_MGN) < 0))
                             lOrient = Balloon.NotiOrientationConst.DownRight
-                        Case (iX + 17 < 0)
+                        Case (iX + ARR_MGN < 0)
                             lOrient = Balloon.NotiOrientationConst.UpRight
-                        Case (ArroyPoint.Y - iTop - 17 >= 0)
+                        Case (ArrowPoint.Y - iTop - ARR_MGN >= 0)
                             Exit Do
                         Case Else
                             lOrient = Balloon.NotiOrientationConst.DownLeft
@@ -713,16 +713,16 @@ Public Class BalloonIt
 
                 Case Balloon.NotiOrientationConst.DownRight
                     pBalloon.ArrowPos = Balloon.ArrowPosition.UpLeft
-                    iX = ArroyPoint.X - 17 - 15
-                    iY = ArroyPoint.Y
+                    iX = ArrowPoint.X - ARR_MGN - 15
+                    iY = ArrowPoint.Y
                     pBalloon.miArrowX = (15)
 
                     Select Case True
-                        Case (((iX + 17 + iLft) > iScW) And (ArroyPoint.Y + iTop + 17) > iScH)
+                        Case (((iX + ARR_MGN + iLft) > iScW) And (ArrowPoint.Y + iTop + ARR_MGN) > iScH)
                             lOrient = Balloon.NotiOrientationConst.UpRight
-                        Case ((iX + 17 + iLft) > iScW)
+                        Case ((iX + ARR_MGN + iLft) > iScW)
                             lOrient = Balloon.NotiOrientationConst.DownLeft
-                        Case (ArroyPoint.Y + iTop + 17 <= iScH)
+                        Case (ArrowPoint.Y + iTop + ARR_MGN <= iScH)
                             Exit Do
                         Case Else
                             lOrient = Balloon.NotiOrientationConst.UpRight
@@ -730,16 +730,16 @@ Public Class BalloonIt
 
                 Case Balloon.NotiOrientationConst.UpRight
                     pBalloon.ArrowPos = Balloon.ArrowPosition.DownLeft
-                    iX = ArroyPoint.X - 17 - 15
-                    iY = ArroyPoint.Y - 17 - (iH - 17)
+                    iX = ArrowPoint.X - ARR_MGN - 15
+                    iY = ArrowPoint.Y - ARR_MGN - (iH - ARR_MGN)
                     pBalloon.miArrowX = (15)
 
                     Select Case True
-                        Case (((iX + 17 + iLft) > iScW) And (ArroyPoint.Y - iTop - 17 < 0))
+                        Case (((iX + ARR_MGN + iLft) > iScW) And (ArrowPoint.Y - iTop - ARR_MGN < 0))
                             lOrient = Balloon.NotiOrientationConst.DownLeft
-                        Case ((iX + 17 + iLft) > iScW)
+                        Case ((iX + ARR_MGN + iLft) > iScW)
                             lOrient = Balloon.NotiOrientationConst.UpLeft
-                        Case (ArroyPoint.Y - iTop - 17 >= 0)
+                        Case (ArrowPoint.Y - iTop - ARR_MGN >= 0)
                             Exit Do
                         Case Else
                             lOrient = Balloon.NotiOrientationConst.DownRight
@@ -747,18 +747,18 @@ Public Class BalloonIt
 
                 Case Balloon.NotiOrientationConst.LeftUp
                     pBalloon.ArrowPos = Balloon.ArrowPosition.Right
-                    iX = ArroyPoint.X - iW
+                    iX = ArrowPoint.X - iW
                     ' The right arrow tip sits 17 + miArrowY from the top. This shift together
-                    ' with miArrowY = iTop - 32 lands the tip on ArroyPoint.Y.
-                    iY = ArroyPoint.Y - iTop + 15
-                    pBalloon.miArrowY = (iTop - 17 - 15)
+                    ' with miArrowY = iTop - 32 lands the tip on ArrowPoint.Y.
+                    iY = ArrowPoint.Y - iTop + 15
+                    pBalloon.miArrowY = (iTop - ARR_MGN - 15)
 
                     Select Case True
-                        Case ((iX + 17 < 0) And (iY + 17 < 0))
+                        Case ((iX + ARR_MGN < 0) And (iY + ARR_MGN < 0))
                             lOrient = Balloon.NotiOrientationConst.RightDown
-                        Case (iX + 17 < 0)
+                        Case (iX + ARR_MGN < 0)
                             lOrient = Balloon.NotiOrientationConst.RightUp
-                        Case (iY + 17 >= 0)
+                        Case (iY + ARR_MGN >= 0)
                             Exit Do
                         Case Else
                             lOrient = Balloon.NotiOrientationConst.LeftDown
@@ -766,16 +766,16 @@ Public Class BalloonIt
 
                 Case Balloon.NotiOrientationConst.LeftDown
                     pBalloon.ArrowPos = Balloon.ArrowPosition.Right
-                    iX = ArroyPoint.X - iW
-                    iY = ArroyPoint.Y - 17 - 15
+                    iX = ArrowPoint.X - iW
+                    iY = ArrowPoint.Y - ARR_MGN - 15
                     pBalloon.miArrowY = (15)
 
                     Select Case True
-                        Case ((iX + 17 < 0) And ((iY + iTop + 17) > iScH))
+                        Case ((iX + ARR_MGN < 0) And ((iY + iTop + ARR_MGN) > iScH))
                             lOrient = Balloon.NotiOrientationConst.RightUp
-                        Case (iX + 17 < 0)
+                        Case (iX + ARR_MGN < 0)
                             lOrient = Balloon.NotiOrientationConst.RightDown
-                        Case ((iY + iTop + 17) <= iScH)
+                        Case ((iY + iTop + ARR_MGN) <= iScH)
                             Exit Do
                         Case Else
                             lOrient = Balloon.NotiOrientationConst.LeftUp
@@ -783,16 +783,16 @@ Public Class BalloonIt
 
                 Case Balloon.NotiOrientationConst.RightUp
                     pBalloon.ArrowPos = Balloon.ArrowPosition.Left
-                    iX = ArroyPoint.X
-                    iY = ArroyPoint.Y - iTop + 15
-                    pBalloon.miArrowY = (iTop - 17 - 15)
+                    iX = ArrowPoint.X
+                    iY = ArrowPoint.Y - iTop + 15
+                    pBalloon.miArrowY = (iTop - ARR_MGN - 15)
 
                     Select Case True
-                        Case (((iX + iLft + 17) > iScW) And (iY + 17 < 0))
+                        Case (((iX + iLft + ARR_MGN) > iScW) And (iY + ARR_MGN < 0))
                             lOrient = Balloon.NotiOrientationConst.LeftDown
-                        Case ((ArroyPoint.X + iLft + 17) > iScW)
+                        Case ((ArrowPoint.X + iLft + ARR_MGN) > iScW)
                             lOrient = Balloon.NotiOrientationConst.LeftUp
-                        Case (iY + 17 >= 0)
+                        Case (iY + ARR_MGN >= 0)
                             Exit Do
                         Case Else
                             lOrient = Balloon.NotiOrientationConst.RightDown
@@ -800,16 +800,16 @@ Public Class BalloonIt
 
                 Case Balloon.NotiOrientationConst.RightDown
                     pBalloon.ArrowPos = Balloon.ArrowPosition.Left
-                    iX = ArroyPoint.X
-                    iY = ArroyPoint.Y - 17 - 15
+                    iX = ArrowPoint.X
+                    iY = ArrowPoint.Y - ARR_MGN - 15
                     pBalloon.miArrowY = (15)
 
                     Select Case True
-                        Case (((iX + iLft + 17) > iScW) And ((iY + iTop + 17) > iScH))
+                        Case (((iX + iLft + ARR_MGN) > iScW) And ((iY + iTop + ARR_MGN) > iScH))
                             lOrient = Balloon.NotiOrientationConst.LeftUp
-                        Case ((iX + iLft + 17) > iScW)
+                        Case ((iX + iLft + ARR_MGN) > iScW)
                             lOrient = Balloon.NotiOrientationConst.LeftDown
-                        Case ((iY + iTop + 17) <= iScH)
+                        Case ((iY + iTop + ARR_MGN) <= iScH)
                             Exit Do
                         Case Else
                             lOrient = Balloon.NotiOrientationConst.RightUp
@@ -992,7 +992,7 @@ Public Class BalloonIt
     Private Sub MakeCloseEffect()
 
         Select Case miShowEffect
-            Case 2
+            Case Balloon.ShowEffectsConst.FadeInOut
                 Call EffectFadeOut()
         End Select
 
@@ -1064,7 +1064,7 @@ Public Class BalloonIt
         liSpd = 100
 
         Me.Opacity = 0
-        ShowWindow(Me.Handle.ToInt32, 4)
+        ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
         Me.Refresh()
         Me.Visible = False
         Me.Opacity = pBalloon.Opacity
@@ -1124,7 +1124,7 @@ Public Class BalloonIt
         liSpd = 100
 
         Me.Opacity = 0
-        ShowWindow(Me.Handle.ToInt32, 4)
+        ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
         Me.Refresh()
         Me.Opacity = pBalloon.Opacity
         Me.Refresh()
@@ -1149,9 +1149,9 @@ Public Class BalloonIt
     Private Sub MakeOpenEffect_SW()
 
         Select Case miShowEffect
-            Case 1, 2
+            Case Balloon.ShowEffectsConst.FadeIn, Balloon.ShowEffectsConst.FadeInOut
                 EffectFadeIn_SW()
-            Case 3
+            Case Balloon.ShowEffectsConst.Flashing
                 EffectFlashing_SW()
             Case Else
         End Select
@@ -1161,7 +1161,7 @@ Public Class BalloonIt
     Private Sub MakeCloseEffect_SW()
 
         Select Case miShowEffect
-            Case 2
+            Case Balloon.ShowEffectsConst.FadeInOut
                 EffectFadeOut_SW()
 
             Case Else
@@ -1213,14 +1213,14 @@ Public Class BalloonIt
 
         ' Effects play only on layered windows. Their errors are swallowed so the balloon still
         ' loads.
-        If gbLayeresWin Then
+        If gbLayeredWin Then
             Try
 
                 Select Case miShowEffect
-                    Case 1, 2
+                    Case Balloon.ShowEffectsConst.FadeIn, Balloon.ShowEffectsConst.FadeInOut
                         Me.Visible = False
                         EffectFadeIn()
-                    Case 3
+                    Case Balloon.ShowEffectsConst.Flashing
                         EffectFlashing()
                 End Select
             Catch
@@ -1232,9 +1232,9 @@ Public Class BalloonIt
     ' formulario Cerrado ()
     Private Sub frmBalloonIt_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
 
-        If gbLayeresWin Then
+        If gbLayeredWin Then
             Select Case miShowEffect
-                Case 2
+                Case Balloon.ShowEffectsConst.FadeInOut
                     Call EffectFadeOut()
             End Select
         End If

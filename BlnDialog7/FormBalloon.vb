@@ -21,15 +21,14 @@ Public Class FormBalloon
     Dim mbSepLine As Boolean = False
     Dim mbTextBox As Boolean = False
     ''' <summary>
-    ''' Starts at two lines, the same as DEFAULT_TBLINES; the setter takes any value without a range
-    ''' check.
+    ''' Starts at DEFAULT_TBLINES; the setter takes any value without a range check.
     ''' </summary>
-    Dim miTextBoxLines As Integer = 2
+    Dim miTextBoxLines As Integer = DEFAULT_TBLINES
     ''' <summary>
     ''' No icon is shown unless one is set.
     ''' </summary>
     Dim miIcon As Balloon.MessageBalloonIcon = Balloon.MessageBalloonIcon.None
-    Dim miDefaulButton As Balloon.MessageBalloonDefaultButton
+    Dim miDefaultButton As Balloon.MessageBalloonDefaultButton
     Dim miID As Integer = 0
     Dim miTBoxEnterAction As Balloon.TextBoxEnterActionConst
     Const DEFAULT_TBLINES As Integer = 2
@@ -55,10 +54,10 @@ Public Class FormBalloon
 
     Public Property DefaultButton() As Balloon.MessageBalloonDefaultButton
         Get
-            Return miDefaulButton
+            Return miDefaultButton
         End Get
         Set(ByVal Value As Balloon.MessageBalloonDefaultButton)
-            miDefaulButton = Value
+            miDefaultButton = Value
         End Set
     End Property
 

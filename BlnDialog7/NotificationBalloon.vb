@@ -7,7 +7,7 @@ Public Class NotificationBalloon
     Inherits FormBalloon
 
     Dim mbCloseButton As Boolean = False
-    Dim mpointArroyPoint As Point
+    Dim mpointArrowPoint As Point
     ''' <summary>
     ''' Zero until set; the setter accepts any value, including a negative one.
     ''' </summary>
@@ -28,11 +28,11 @@ Public Class NotificationBalloon
     Public Property ArrowPoint() As Point
 
         Get
-            Return mpointArroyPoint
+            Return mpointArrowPoint
         End Get
 
         Set(ByVal Value As Point)
-            mpointArroyPoint = Value
+            mpointArrowPoint = Value
         End Set
 
     End Property
@@ -52,7 +52,7 @@ Public Class NotificationBalloon
     ''' Shorthand for assigning ArrowPoint from separate coordinates.
     ''' </summary>
     Public Sub SetArrowPoint(ByVal X As Integer, ByVal Y As Integer)
-        mpointArroyPoint = New Point(X, Y)
+        mpointArrowPoint = New Point(X, Y)
     End Sub
 
 End Class

@@ -9,7 +9,7 @@ Imports System.Windows.Forms.Design
 Friend Class SkinFileVEditor
     Inherits UITypeEditor
 
-    Private medsvrAStyle As IWindowsFormsEditorService
+    Private medsvrSkinFile As IWindowsFormsEditorService
     Const DLGSKINFILTER As String = "BalloonDialog skins (*.bds)|*.bds"
 
     Public Overloads Overrides Function EditValue(ByVal context As ITypeDescriptorContext, _
@@ -24,9 +24,9 @@ Friend Class SkinFileVEditor
         If Not (context Is Nothing) AndAlso Not (context.Instance Is Nothing) AndAlso Not (provider Is Nothing) Then
 
             'Get edit service
-            medsvrAStyle = CType(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
+            medsvrSkinFile = CType(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
 
-            If Not (medsvrAStyle Is Nothing) Then
+            If Not (medsvrSkinFile Is Nothing) Then
 
                 Dim loSkinFile As New OpenFileDialog
 
@@ -59,8 +59,8 @@ Friend Class SkinFileVEditor
     End Function
 
     Private Sub ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
-        If Not (medsvrAStyle Is Nothing) Then
-            medsvrAStyle.CloseDropDown()
+        If Not (medsvrSkinFile Is Nothing) Then
+            medsvrSkinFile.CloseDropDown()
         End If
     End Sub
 

@@ -40,11 +40,11 @@ Partial Friend Class frmBalloon
     Private mbLabelBtnDown As Boolean
 
     ' UTILIZADO PARA CONTROLAR EL EVENTO FOCUS EN EL FORMULARIO
-    Private mbAcrivated As Boolean
+    Private mbActivated As Boolean
     Private miSepLinePosY As Integer
 
     ' GUARDAN EL ESTADO DEL SHIF PARA EL EVENTO KEYENTER
-    Private mbShifDown As Boolean
+    Private mbShiftDown As Boolean
 
     ' GUARDA EL ESTADO DE VISUALIZACION DE MARCOS ALREDEDOR DE LOS BOTONES
     Private mbDrawFocus As Boolean
@@ -133,15 +133,15 @@ Partial Friend Class frmBalloon
     End Sub
 
     Private Sub ShowMe()
-        If gbLayeresWin Then
+        If gbLayeredWin Then
             ' OCULTAR EL FORMULARIO
             ' PARA VISUALIZARLO POR PRIMERA VEZ CON EL FADE-IN
             If pBalloon.ShowEffect = Balloon.ShowEffectsConst.None Then
                 Opacity = 0
-                ShowWindow(Handle.ToInt32, 4)
+                ShowWindow(Handle.ToInt32, SW_SHOWNOACTIVATE)
                 Refresh()
                 ' ShowDialog cannot show a form that is already visible. The form is first shown
-                ' at opacity 0 (ShowWindow command 4 shows it without activating) so it gets
+                ' at opacity 0 (SW_SHOWNOACTIVATE shows it without activating) so it gets
                 ' created and painted unseen. It is then hidden, and its opacity is restored
                 ' before the dialog opens.
                 Visible = False
@@ -331,11 +331,11 @@ Partial Friend Class frmBalloon
         Dim iBtn As Integer
 
         Select Case defaultButton
-            Case defaultButton.Button1
+            Case Balloon.MessageBalloonDefaultButton.Button1
                 iBtn = 1
-            Case defaultButton.Button2
+            Case Balloon.MessageBalloonDefaultButton.Button2
                 iBtn = 2
-            Case defaultButton.Button3
+            Case Balloon.MessageBalloonDefaultButton.Button3
                 iBtn = 3
             Case Else
                 iBtn = 1
@@ -360,12 +360,12 @@ Partial Friend Class frmBalloon
         mbitmapButton = pBalloon.ButtonImage
 
         If mbitmapButton Is Nothing Then
-            mbitmapButton = CType(gResMan.GetObject("Button"), Bitmap)
+            mbitmapButton = CType(gResMan.GetObject(RESB_BUTTON), Bitmap)
         End If
 
         ' The bitmap stacks 4 button states vertically. A bitmap 92 pixels tall gives a 23-pixel
         ' button, and a state value of n is read from row n * 23 (see SetButtonState).
-        miBtnHeight = mbitmapButton.Height / 4
+        miBtnHeight = mbitmapButton.Height / CANT_BUT_STATES
         miBtnWidth = mbitmapButton.Width
 
     End Sub
@@ -732,13 +732,13 @@ Partial Friend Class frmBalloon
 
     Private Sub frmBalloon_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         ' Tracks Shift so btnCatchFocus_Enter knows the direction to move.
-        mbShifDown = e.Shift
+        mbShiftDown = e.Shift
     End Sub
 
     Private Sub frmBalloon_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim i As Integer
 
-        mbShifDown = e.Shift
+        mbShiftDown = e.Shift
 
         Select Case e.KeyCode
             Case Keys.Enter
@@ -822,9 +822,9 @@ Partial Friend Class frmBalloon
 
         ' Ignored until the first Activated, because frmBalloon_Activated sets the initial focus
         ' itself.
-        If Not mbAcrivated Then Exit Sub
+        If Not mbActivated Then Exit Sub
 
-        If mbShifDown Then
+        If mbShiftDown Then
             miCtrlConFoco = miCtrlConFoco - 1
             ' Shift state comes from the KeyDown/KeyUp handlers. With 3 entries, Shift+Tab from
             ' entry 1 gives 0, which wraps to 3, and Tab from 3 wraps to 1.
@@ -850,14 +850,14 @@ Partial Friend Class frmBalloon
         End If
 
         ' The character is activated on every activation, but initial focus is set only once.
-        If mbAcrivated Then Exit Sub
+        If mbActivated Then Exit Sub
 
         If mbInput Then
             miCtrlConFoco = miTabIdxTBox
         End If
 
         ChangeFocus(miCtrlConFoco)
-        mbAcrivated = True
+        mbActivated = True
 
     End Sub
 #End Region

@@ -115,23 +115,23 @@ Friend Sub PlayIconSound(ByVal IcoNumber As Balloon.MessageBalloonIcon)
     ' No icon
     Case Balloon.MessageBalloonIcon.None
       uSnd = pBalloon.IconNoneSound
-      sSndFile = ".Default"
+      sSndFile = SND_SDEFAULT
       ' Error Message
     Case Balloon.MessageBalloonIcon.IcoError
       uSnd = pBalloon.IconStopSound
-      sSndFile = "SystemHand"
+      sSndFile = SND_SHAND
       ' Query
     Case Balloon.MessageBalloonIcon.IcoQuestion
       uSnd = pBalloon.IconQuestionSound
-      sSndFile = "SystemQuestion"
+      sSndFile = SND_SQUESTION
       ' Warning
     Case Balloon.MessageBalloonIcon.IcoWarning
       uSnd = pBalloon.IconExclamationSound
-      sSndFile = "SystemExclamation"
+      sSndFile = SND_SEXCLAMATION
       ' Info
     Case Balloon.MessageBalloonIcon.IcoAsterisk
       uSnd = pBalloon.IconInformationSound
-      sSndFile = "SystemAsterisk"
+      sSndFile = SND_SASTERISK
       ' Custom
     Case Balloon.MessageBalloonIcon.IcoCustom
       uSnd = pBalloon.IconCustomSound
@@ -149,7 +149,7 @@ Friend Sub PlayIconSound(ByVal IcoNumber As Balloon.MessageBalloonIcon)
   ' Failures from PlaySound are ignored, so a missing sound never stops the balloon.
   Try
     ' Play the sound defined by Pallete or by Icon
-    PlaySound(sSndFile, 0, 1)
+    PlaySound(sSndFile, 0, SND_ASYNC)
   Catch
   End Try
 End Sub  'PlayIconSound
@@ -505,9 +505,7 @@ Friend Sub CreateFormRegion(ByVal iW As Integer, ByVal iH As Integer, _
 End Sub
 
 Private Sub DrawBalloonBorder(ByVal e As System.Windows.Forms.PaintEventArgs)
-  Dim PaintFrameBorder As Graphics = e.Graphics
-
-  PaintFrameBorder.DrawPath(mpenBorder, mregionPath)
+  e.Graphics.DrawPath(mpenBorder, mregionPath)
 End Sub
 
 Private Sub DrawIcon(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -518,7 +516,7 @@ Private Sub DrawIcon(ByVal e As System.Windows.Forms.PaintEventArgs)
       ' From file with one icon
     Case IconType.Custom
       If Not pBalloon.CustomIcon Is Nothing Then
-        e.Graphics.DrawImage(CType(pBalloon.CustomIcon, Image), mIcon.DestRect, _
+        e.Graphics.DrawImage(pBalloon.CustomIcon, mIcon.DestRect, _
                       0, 0, mIcon.Size.Width, mIcon.Size.Height, _
                       GraphicsUnit.Pixel, _
                       pBalloon.mimageAttr)
@@ -527,7 +525,7 @@ Private Sub DrawIcon(ByVal e As System.Windows.Forms.PaintEventArgs)
       ' From file with the icon collection
     Case IconType.CustomSystem
       If Not pBalloon.CustomSysIcons Is Nothing Then
-        e.Graphics.DrawImage(CType(pBalloon.CustomSysIcons, Image), mIcon.DestRect, _
+        e.Graphics.DrawImage(pBalloon.CustomSysIcons, mIcon.DestRect, _
                       mIcon.SourceX, mIcon.SourceY, mIcon.Size.Width, mIcon.Size.Height, _
                       GraphicsUnit.Pixel, _
                       pBalloon.mimageAttr)
@@ -589,15 +587,15 @@ Friend Sub SetBackGroundImage()
   Dim iTileH, iTileW As Integer
 
   Select Case miBGroundStyle
-    Case 2
+    Case Balloon.BackGroundStyleConst.UpLeftCorner
       ' Use the image as it is
       Me.BackgroundImage = pBalloon.BackgroundImage
 
-    Case 1
+    Case Balloon.BackGroundStyleConst.Stretch
       ' Stretch
       Me.BackgroundImage = New Bitmap(pBalloon.BackgroundImage, Me.Width, Me.Height)
 
-    Case 3
+    Case Balloon.BackGroundStyleConst.IconSectorCorner
       ' Copy the image without its top strip when small icons are used
       iOffsetY = IIf(pBalloon.IconSize = Balloon.IconSizeConst.Small_16x16px, 16, 0)
       iCropW = pBalloon.BackgroundImage.Width
@@ -611,7 +609,7 @@ Friend Sub SetBackGroundImage()
       grCrop.Dispose()
       bmpCrop.Dispose()
 
-    Case 0
+    Case Balloon.BackGroundStyleConst.Tile
       ' Repeat the image over the whole balloon starting at left-top corner
       bmpTile = New Bitmap(Me.Width, Me.Height)
       grTile = Graphics.FromImage(bmpTile)
@@ -706,7 +704,7 @@ Friend Sub SetIcon(ByVal IcoNumber As Balloon.MessageBalloonIcon)
       ' The Custom type replaces the type chosen above. Its size is the image size, or the 32 or
       ' 16 px size set above when CustomIcon is Nothing.
       If Not pBalloon.CustomIcon Is Nothing Then
-        mIcon.Size = New Size(CType(pBalloon.CustomIcon, Image).Width, CType(pBalloon.CustomIcon, Image).Height)
+        mIcon.Size = New Size(pBalloon.CustomIcon.Width, pBalloon.CustomIcon.Height)
       End If
       mIcon.DestRect = New Rectangle(ARR_MGN + SEP, ARR_MGN + SEP, mIcon.Size.Width, mIcon.Size.Height)
   End Select
@@ -900,11 +898,11 @@ End Sub
 
 ''' <summary>
 ''' Starts with pBalloon.NotiOrientation. Each orientation sets the position and arrow offset so the
-''' arrow tip lands on ArroyPoint. If the balloon would cross a screen edge, it switches to another
+''' arrow tip lands on ArrowPoint. If the balloon would cross a screen edge, it switches to another
 ''' orientation and tries again. The loop exits only when an orientation passes its checks or
 ''' NotiOrientation matches no case.
 ''' </summary>
-Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
+Public Sub MoveToPoint(ByVal ArrowPoint As System.Drawing.Point)
   ' Balloon Width and Height
   Dim bw, bh As Integer
   ' Balloon position
@@ -928,7 +926,7 @@ Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
   scrH = Screen.PrimaryScreen.Bounds.Height
 
   'Determine the overlapping of the Balloon and a corner
-  'on the ArroyPoint or cursor
+  'on the ArrowPoint or cursor
   iLimitW = Me.Width - 34 : iLimitH = Me.Height - 34
 
   'Try the orientations until the balloon fits in the screen
@@ -941,20 +939,20 @@ Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
       Case Balloon.NotiOrientationConst.UpLeft
         pBalloon.ArrowPos = Balloon.ArrowPosition.DownRight
         'Generally the balloon will be at left up corner of the arrow, and the arrow at down right
-        bx = ArroyPoint.X - iLimitW + 15 - ARR_MGN
-        ' by = ArroyPoint.Y - bh, so the form's bottom edge is on the point.
-        by = ArroyPoint.Y - ARR_MGN - (bh - ARR_MGN)
+        bx = ArrowPoint.X - iLimitW + 15 - ARR_MGN
+        ' by = ArrowPoint.Y - bh, so the form's bottom edge is on the point.
+        by = ArrowPoint.Y - ARR_MGN - (bh - ARR_MGN)
         ' The down-right tip is at ARR_MGN + miArrowX inside the form. Adding bx puts it exactly
-        ' on ArroyPoint.X, because the 15, ARR_MGN and iLimitW terms cancel.
+        ' on ArrowPoint.X, because the 15, ARR_MGN and iLimitW terms cancel.
         pBalloon.miArrowX = ARR_MGN + iLimitW - ARR_WIDE_XP - 15
-        'If the down Arrow don't see the cursor ArroyPoint, we will change the balloon orientation
-        If bx + ARR_MGN < 0 And ArroyPoint.Y - iLimitH - ARR_MGN < 0 Then
+        'If the down Arrow don't see the cursor ArrowPoint, we will change the balloon orientation
+        If bx + ARR_MGN < 0 And ArrowPoint.Y - iLimitH - ARR_MGN < 0 Then
           'If the balloon UP LEFT is off the view, we will set orientation to DOWN RIGHT
           tnoti = Balloon.NotiOrientationConst.DownRight
         ElseIf bx + ARR_MGN < 0 Then
           'If balloon overlapped th screen left margin, set it right
           tnoti = Balloon.NotiOrientationConst.UpRight
-        ElseIf ArroyPoint.Y - iLimitH - ARR_MGN < 0 Then
+        ElseIf ArrowPoint.Y - iLimitH - ARR_MGN < 0 Then
           'If balloon overlapped th screen upper margin, set it down
           tnoti = Balloon.NotiOrientationConst.DownLeft
         Else
@@ -965,17 +963,17 @@ Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
         pBalloon.ArrowPos = Balloon.ArrowPosition.DownLeft
         ' The tip is at ARR_MGN + 15 = 32 px from the form's left, so bx = X - 32 puts it on the
         ' point.
-        bx = ArroyPoint.X - ARR_MGN - 15
-        by = ArroyPoint.Y - ARR_MGN - (bh - ARR_MGN)
+        bx = ArrowPoint.X - ARR_MGN - 15
+        by = ArrowPoint.Y - ARR_MGN - (bh - ARR_MGN)
         pBalloon.miArrowX = 15
         If bx + ARR_MGN + iLimitW > scrW And _
-          ArroyPoint.Y - iLimitH - ARR_MGN < 0 Then
+          ArrowPoint.Y - iLimitH - ARR_MGN < 0 Then
           'If the balloon UP RIGHT is off the view, we will set orientation to DOWN LEFT
           tnoti = Balloon.NotiOrientationConst.DownLeft
         ElseIf bx + ARR_MGN + iLimitW > scrW Then
           'If balloon overlapped th screen right margin, set it left
           tnoti = Balloon.NotiOrientationConst.UpLeft
-        ElseIf ArroyPoint.Y - iLimitH - ARR_MGN < 0 Then
+        ElseIf ArrowPoint.Y - iLimitH - ARR_MGN < 0 Then
           'If balloon overlapped th screen upper margin, set it down
           tnoti = Balloon.NotiOrientationConst.DownRight
         Else
@@ -984,16 +982,16 @@ Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
 
       Case Balloon.NotiOrientationConst.DownLeft
         pBalloon.ArrowPos = Balloon.ArrowPosition.UpRight
-        bx = ArroyPoint.X - iLimitW + 15 - ARR_MGN
-        by = ArroyPoint.Y
+        bx = ArrowPoint.X - iLimitW + 15 - ARR_MGN
+        by = ArrowPoint.Y
         pBalloon.miArrowX = ARR_MGN + iLimitW - ARR_WIDE_XP - 15
-        If bx + ARR_MGN < 0 And ArroyPoint.Y + iLimitH + ARR_MGN > scrH Then
+        If bx + ARR_MGN < 0 And ArrowPoint.Y + iLimitH + ARR_MGN > scrH Then
           'If the balloon DOWN LEFT is off the view, we will set orientation to UP RIGHT
           tnoti = Balloon.NotiOrientationConst.UpRight
         ElseIf bx + ARR_MGN < 0 Then
           'If balloon overlapped th screen left margin, set it right
           tnoti = Balloon.NotiOrientationConst.DownRight
-        ElseIf ArroyPoint.Y + iLimitH + ARR_MGN > scrH Then
+        ElseIf ArrowPoint.Y + iLimitH + ARR_MGN > scrH Then
           'If balloon overlapped th screen lower margin, set it up
           tnoti = Balloon.NotiOrientationConst.UpLeft
         Else
@@ -1002,18 +1000,18 @@ Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
 
       Case Balloon.NotiOrientationConst.DownRight
         pBalloon.ArrowPos = Balloon.ArrowPosition.UpLeft
-        ' by = ArroyPoint.Y puts the up arrow's vertex (y = 0) on the point.
-        bx = ArroyPoint.X - ARR_MGN - 15
-        by = ArroyPoint.Y
+        ' by = ArrowPoint.Y puts the up arrow's vertex (y = 0) on the point.
+        bx = ArrowPoint.X - ARR_MGN - 15
+        by = ArrowPoint.Y
         pBalloon.miArrowX = 15
         If bx + ARR_MGN + iLimitW > scrW And _
-          ArroyPoint.Y + iLimitH + ARR_MGN > scrH Then
+          ArrowPoint.Y + iLimitH + ARR_MGN > scrH Then
           'If the balloon DOWN RIGHT is off the view, we will change the orientation
           tnoti = Balloon.NotiOrientationConst.UpRight
         ElseIf bx + ARR_MGN + iLimitW > scrW Then
           'If balloon overlapped th screen right margin, set it left
           tnoti = Balloon.NotiOrientationConst.DownLeft
-        ElseIf (ArroyPoint.Y + iLimitH + ARR_MGN) > scrH Then
+        ElseIf (ArrowPoint.Y + iLimitH + ARR_MGN) > scrH Then
           'If balloon overlapped th screen lower margin, set it up
           tnoti = Balloon.NotiOrientationConst.UpRight
         Else
@@ -1022,8 +1020,8 @@ Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
 
       Case Balloon.NotiOrientationConst.LeftUp
         pBalloon.ArrowPos = Balloon.ArrowPosition.Right
-        bx = ArroyPoint.X - bw
-        by = ArroyPoint.Y - iLimitH + 15
+        bx = ArrowPoint.X - bw
+        by = ArrowPoint.Y - iLimitH + 15
         pBalloon.miArrowY = iLimitH - ARR_MGN - 15
         If bx + ARR_MGN < 0 And by + ARR_MGN < 0 Then
           tnoti = Balloon.NotiOrientationConst.RightDown
@@ -1037,8 +1035,8 @@ Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
 
       Case Balloon.NotiOrientationConst.LeftDown
         pBalloon.ArrowPos = Balloon.ArrowPosition.Right
-        bx = ArroyPoint.X - bw
-        by = ArroyPoint.Y - ARR_MGN - 15
+        bx = ArrowPoint.X - bw
+        by = ArrowPoint.Y - ARR_MGN - 15
         pBalloon.miArrowY = 15
         If bx + ARR_MGN < 0 And by + iLimitH + ARR_MGN > scrH Then
           tnoti = Balloon.NotiOrientationConst.RightUp
@@ -1052,14 +1050,14 @@ Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
 
       Case Balloon.NotiOrientationConst.RightUp
         pBalloon.ArrowPos = Balloon.ArrowPosition.Left
-        ' bx = ArroyPoint.X puts the left arrow's tip (x = 0) on the point.
-        bx = ArroyPoint.X
-        by = ArroyPoint.Y - iLimitH + 15
+        ' bx = ArrowPoint.X puts the left arrow's tip (x = 0) on the point.
+        bx = ArrowPoint.X
+        by = ArrowPoint.Y - iLimitH + 15
         pBalloon.miArrowY = iLimitH - ARR_MGN - 15
         If bx + iLimitW + ARR_MGN > scrW And by + ARR_MGN < 0 Then
           'If the balloon RIGHT UP is off the view, we will set orientation to LEFT DOWN
           tnoti = Balloon.NotiOrientationConst.LeftDown
-        ElseIf ArroyPoint.X + iLimitW + ARR_MGN > scrW Then
+        ElseIf ArrowPoint.X + iLimitW + ARR_MGN > scrW Then
           'If balloon overlapped th screen right margin, set it left
           tnoti = Balloon.NotiOrientationConst.LeftUp
         ElseIf by + ARR_MGN < 0 Then
@@ -1071,8 +1069,8 @@ Public Sub MoveToPoint(ByVal ArroyPoint As System.Drawing.Point)
 
       Case Balloon.NotiOrientationConst.RightDown
         pBalloon.ArrowPos = Balloon.ArrowPosition.Left
-        bx = ArroyPoint.X
-        by = ArroyPoint.Y - ARR_MGN - 15
+        bx = ArrowPoint.X
+        by = ArrowPoint.Y - ARR_MGN - 15
         pBalloon.miArrowY = 15
         If bx + iLimitW + ARR_MGN > scrW And _
           by + iLimitH + ARR_MGN > scrH Then
@@ -1245,7 +1243,7 @@ Private Sub EffectFlashing()
 
   Opacity = 0
 
-  ShowWindow(Me.Handle.ToInt32, 4)
+  ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
   Me.Refresh()
 
   Visible = False
@@ -1325,7 +1323,7 @@ Private Sub EffectFlashing_SW()
 
   Opacity = 0
 
-  ShowWindow(Me.Handle.ToInt32, 4)
+  ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
   Me.Refresh()
 
   Opacity = pBalloon.Opacity
@@ -1413,7 +1411,7 @@ Private Sub frmBlnBase_MouseMove(ByVal sender As Object, ByVal e As System.Windo
   If pBalloon.UserMove = False Then Exit Sub
 
   ' Move balloon - if left button (pressed) Mouse-down
-  If CInt(e.Button) = MouseButtons.Left Then
+  If e.Button = MouseButtons.Left Then
     ' The new balloon position is the mouse position
     Dim newPos As Point = Control.MousePosition
     ' Find the top-left corner of the balloon,
@@ -1434,9 +1432,9 @@ Private Sub frmBlnBase_MouseDown(ByVal sender As Object, ByVal e As System.Windo
 End Sub
 
 Private Sub frmBlnBase_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-  ' Effects run only when gbLayeresWin is set. Any exception inside an effect is ignored, and the
+  ' Effects run only when gbLayeredWin is set. Any exception inside an effect is ignored, and the
   ' form stays as the effect left it.
-  If gbLayeresWin Then
+  If gbLayeredWin Then
 
     ' * Windwos 2000 or XP supports LAYERED windows
     Try
@@ -1459,7 +1457,7 @@ Private Sub frmBlnBase_Closed(ByVal sender As Object, ByVal e As System.EventArg
   ' ******************************************************************
   ' Ventana activada en modo efecto fade out
   ' ******************************************************************
-  If gbLayeresWin Then
+  If gbLayeredWin Then
     ' * Windwos 2000 or XP supports LAYERED windows
     Select Case miShowEffect
       Case Balloon.ShowEffectsConst.FadeInOut

@@ -22,9 +22,9 @@ Friend Class frmFormBalloon
     Private miOptBtnOver As Integer = -1
     Private mLabelPos() As structLabelPos
     Private mbLabelBtnDown As Boolean
-    Private mbAcrivated As Boolean
+    Private mbActivated As Boolean
     Private miSepLinePosY As Integer
-    Private mbShifDown As Boolean
+    Private mbShiftDown As Boolean
     Private miTabIdxTBox As Integer
     Private mPenFocusOBtn As New Pen(Color.Black)
     Private mbDrawFocus As Boolean
@@ -94,10 +94,10 @@ Friend Class frmFormBalloon
         ' With layered windows and no show effect, the form is first shown fully transparent
         ' without activation and painted once, then hidden and given its real opacity, before the
         ' actual Show or ShowDialog.
-        If gbLayeresWin Then
+        If gbLayeredWin Then
             If pBalloon.ShowEffect = Balloon.ShowEffectsConst.None Then
                 Me.Opacity = 0
-                ShowWindow(Me.Handle.ToInt32, 4)
+                ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
                 Me.Refresh()
                 Me.Visible = False
                 Me.Opacity = pBalloon.Opacity
@@ -337,7 +337,7 @@ Friend Class frmFormBalloon
         txtTextBox.ForeColor = pBalloon.ForeColor
         txtTextBox.Multiline = True
         ' For example, a font 13 pixels high and 3 lines give a height of 47.
-        txtTextBox.Size = New Size(miBalloonWidth, CInt(txtTextBox.Font.Height * pBalloon.FormBalloon.TextBoxLines) + 8)
+        txtTextBox.Size = New Size(miBalloonWidth, txtTextBox.Font.Height * pBalloon.FormBalloon.TextBoxLines + 8)
         txtTextBox.Text = pBalloon.FormBalloon.TextBoxText
         If Len(txtTextBox.Text) Then txtTextBox.SelectAll()
         txtTextBox.BackColor = pBalloon.TextBoxColor
@@ -487,16 +487,16 @@ Friend Class frmFormBalloon
     Private Sub SetButtonsImage()
         If miBtnCant = 0 Then Exit Sub
         mbitmapButton = pBalloon.ButtonImage
-        If mbitmapButton Is Nothing Then mbitmapButton = gResMan.GetObject("Button")
+        If mbitmapButton Is Nothing Then mbitmapButton = gResMan.GetObject(RESB_BUTTON)
         'Los bitmaps siempre tienen 4 estados (up, down, over, disabled)
-        miBtnHeight = CInt(mbitmapButton.Height / 4)
+        miBtnHeight = CInt(mbitmapButton.Height / CANT_BUT_STATES)
         miBtnWidth = mbitmapButton.Width
     End Sub
     Private Sub SetOptButtonsImage()
         mbitmapOptButton = pBalloon.OptButtonImage
-        If mbitmapOptButton Is Nothing Then mbitmapOptButton = gResMan.GetObject("OptButton")
+        If mbitmapOptButton Is Nothing Then mbitmapOptButton = gResMan.GetObject(RESB_OPTBUTTON)
         'Los bitmaps siempre tienen 4 estados (up, down, over, disabled)
-        miOptBtnHeight = CInt(mbitmapOptButton.Height / 4)
+        miOptBtnHeight = CInt(mbitmapOptButton.Height / CANT_BUT_STATES)
         miOptBtnWidth = mbitmapOptButton.Width
 
     End Sub
@@ -605,13 +605,13 @@ Friend Class frmFormBalloon
         End If
     End Sub
     Private Sub frmFormBalloon_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
-        mbShifDown = e.Shift
+        mbShiftDown = e.Shift
     End Sub
     Private Sub frmFormBalloon_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim iControlIdx As Integer
 
         ' Shift state is kept so btnCatchFocus_Enter knows the Tab direction.
-        mbShifDown = e.Shift
+        mbShiftDown = e.Shift
         ' Enter acts on the focused entry. In the text box it clicks the first button only when
         ' configured to and at least one button exists; otherwise it does nothing.
         If e.KeyCode = Keys.Enter Then
@@ -648,7 +648,7 @@ Friend Class frmFormBalloon
         'si no esta pulsado el ALT y el foco actual no es un cajón de texto 
         If marrCtlFocus(miCtrlConFoco - 1).type <> Balloon.ControlType.TextBox Then
             For iControlIdx = 0 To marrCtlFocus.GetLength(0) - 1
-                If marrCtlFocus(iControlIdx).Type = Balloon.ControlType.Button And marrCtlFocus(iControlIdx).KeyCodeAccess = CInt(e.KeyCode) Then
+                If marrCtlFocus(iControlIdx).Type = Balloon.ControlType.Button And marrCtlFocus(iControlIdx).KeyCodeAccess = e.KeyCode Then
                     ChangeFocus(marrCtlFocus(iControlIdx).TabIndex)
                     pctButtons_Click(mapctButton(marrCtlFocus(iControlIdx).Index), e)
                     Exit Sub
@@ -663,8 +663,8 @@ Friend Class frmFormBalloon
     ''' activation so the initial focus setup does not cycle.
     ''' </summary>
     Private Sub btnCatchFocus_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCatchFocus.Enter
-        If Not mbAcrivated Then Exit Sub
-        If mbShifDown Then
+        If Not mbActivated Then Exit Sub
+        If mbShiftDown Then
             miCtrlConFoco = miCtrlConFoco - 1
             If miCtrlConFoco = 0 Then miCtrlConFoco = marrCtlFocus.GetLength(0)
         Else
@@ -675,14 +675,14 @@ Friend Class frmFormBalloon
     End Sub
     Private Sub frmFormBalloon_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If Not pBalloon.CharacterObject Is Nothing Then pBalloon.CharacterObject.Activate()
-        If mbAcrivated Then Exit Sub
+        If mbActivated Then Exit Sub
         ' Runs only on the first activation: the text box, when present, gets the first focus
         ' instead of the default button.
         If pBalloon.FormBalloon.TextBox Then
             miCtrlConFoco = miTabIdxTBox
         End If
         ChangeFocus(miCtrlConFoco)
-        mbAcrivated = True
+        mbActivated = True
     End Sub
     Private Sub frmFormBalloon_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'Limpio las colecciones...
@@ -821,7 +821,7 @@ Friend Class frmFormBalloon
         End If
     End Sub
     Private Sub txtTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTextBox.KeyPress
-        pBalloon.RaiseFrmBlnTexBoxKeyPress(miID, e.KeyChar)
+        pBalloon.RaiseFrmBlnTextBoxKeyPress(miID, e.KeyChar)
     End Sub
     Private Sub pctButtons_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         ' ButtonPressed is 1-based, and OptionPressed = 0 means no option was chosen. TextBoxText

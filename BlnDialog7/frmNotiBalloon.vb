@@ -37,13 +37,13 @@ Private Sub frmNotiBalloon_Paint(ByVal eventSender As System.Object, ByVal event
 End Sub
 
 Private Sub frmNotiBalloon_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
-    mbShifDown = eventArgs.Shift
+    mbShiftDown = eventArgs.Shift
 End Sub
 
 Private Sub frmNotiBalloon_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
     Dim iCtr As Integer
 
-    mbShifDown = eventArgs.Shift
+    mbShiftDown = eventArgs.Shift
 
     ' Enter acts on the focused entry. From the text box it clicks the first button only when
     ' TextBoxEnterAction asks for it and at least one button exists; otherwise the key is left to
@@ -84,7 +84,7 @@ Private Sub frmNotiBalloon_KeyDown(ByVal eventSender As System.Object, ByVal eve
             For iCtr = 0 To marrCtlFocus.GetLength(0) - 1
                 'No hay opciones para tecla de acceso que no sea boton
                 If (marrCtlFocus(iCtr).Type = Balloon.ControlType.Button And marrCtlFocus(iCtr).KeyCodeAccess = eventArgs.KeyCode) Then
-                    ChangeFocus((CType(marrCtlFocus(iCtr), structCtlFocus).TabIndex))
+                    ChangeFocus(marrCtlFocus(iCtr).TabIndex)
                     pctButtons_Click(mapctButton.Item(marrCtlFocus(iCtr).Index), eventArgs)
                     Exit For
                 End If
@@ -103,7 +103,7 @@ Private Sub btnCatchFocus_Enter(ByVal eventSender As System.Object, ByVal eventA
 
     ' The Shift state comes from KeyDown/KeyUp, because this Enter event carries no key data.
     ' Example with 4 entries: going back from 1 wraps to 4, and going forward from 4 wraps to 1.
-    If (mbShifDown) Then
+    If (mbShiftDown) Then
         miCtrlConFoco = miCtrlConFoco - 1
         If miCtrlConFoco = 0 Then miCtrlConFoco = marrCtlFocus.GetLength(0)
     Else
@@ -111,16 +111,16 @@ Private Sub btnCatchFocus_Enter(ByVal eventSender As System.Object, ByVal eventA
         If miCtrlConFoco > marrCtlFocus.GetLength(0) Then miCtrlConFoco = 1
     End If
 
-    ChangeFocus((miCtrlConFoco))
+    ChangeFocus(miCtrlConFoco)
 End Sub
 
 Private Sub frmNotiBalloon_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
     ' Runs once. When a text box exists it takes the initial focus instead of the default button.
     If mbActivated = True Then Exit Sub
     If pBalloon.NotificationBalloon.TextBox = True Then
-        miCtrlConFoco = CType(miTabIdxTBox, Integer)
+        miCtrlConFoco = miTabIdxTBox
     End If
-    ChangeFocus((miCtrlConFoco))
+    ChangeFocus(miCtrlConFoco)
     mbActivated = True
 End Sub
 
@@ -504,7 +504,7 @@ Private mbLabelBtnDown As Boolean
 
 Private mbActivated As Boolean
 Private miSepLinePosY As Integer
-Private mbShifDown As Boolean 'Bandera para saber si el boton shift esta precionado
+Private mbShiftDown As Boolean 'Bandera para saber si el boton shift esta precionado
 Private miTabIdxTBox As Integer 'Indica el valor de taindex del textbox
 Private mPenFocusOBtn As New Pen(Color.Black)
 Private mbDrawFocus As Boolean
@@ -576,13 +576,13 @@ Public Sub InicializarForm(ByVal Dialog As Boolean)
     SetBackGroundImage()
 
     SetCtlFocusProperties() 'Ajustar los atributos de los controles para el foco
-    MoveToPoint(CType(pBalloon.NotificationBalloon.ArrowPoint, System.Drawing.Point))
+    MoveToPoint(pBalloon.NotificationBalloon.ArrowPoint)
 
     SetTimeOut()
 
     ' These must be set before ShowMe, since ShowDialog blocks and the handlers read them.
     miID = pBalloon.NotificationBalloon.ID
-    miTBoxEnterAction = CType(pBalloon.NotificationBalloon.TextBoxEnterAction, Balloon.TextBoxEnterActionConst)
+    miTBoxEnterAction = pBalloon.NotificationBalloon.TextBoxEnterAction
 
     PlayNotiSound(piIcon)
     ShowMe(mbDialog)
@@ -596,16 +596,16 @@ Private Sub ShowMe(ByVal Dialog As Boolean)
     If Dialog = True Then
         SetDefaultButton()
 
-        If gbLayeresWin = True Then
+        If gbLayeredWin = True Then
             If pBalloon.ShowEffect = Balloon.ShowEffectsConst.None Then
                 ' The form is shown at zero opacity and refreshed so it is painted once unseen. It
                 ' is then hidden because ShowDialog fails on a form that is already visible, and
                 ' the final opacity is restored before showing.
                 Opacity = 0
-                ShowWindow(Me.Handle.ToInt32, 4)
+                ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
                 Me.Refresh()
                 Me.Visible() = False
-                Opacity = CType(pBalloon.Opacity, Double)
+                Opacity = pBalloon.Opacity
             End If
             Me.ShowDialog()
         Else
@@ -614,9 +614,9 @@ Private Sub ShowMe(ByVal Dialog As Boolean)
     Else
         mbActivated = True
 
-        If gbLayeresWin = True Then
+        If gbLayeredWin = True Then
             Opacity = 0
-            ShowWindow(Me.Handle.ToInt32, 4)
+            ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
             If pBalloon.ShowEffect = Balloon.ShowEffectsConst.None Then
                 Me.Refresh()
                 Opacity = pBalloon.Opacity
@@ -624,7 +624,7 @@ Private Sub ShowMe(ByVal Dialog As Boolean)
 
             MakeOpenEffect_SW()
         Else
-            ShowWindow(Me.Handle.ToInt32, 4)
+            ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
         End If
     End If
 End Sub
@@ -638,7 +638,7 @@ Private Sub PlayNotiSound(ByVal Icon As Integer)
         Case Balloon.NotificationSoundsConst.Custom
             sSound = pBalloon.CustomSoundFile
         Case Balloon.NotificationSoundsConst.SystemSound
-            sSound = "SystemNotification"
+            sSound = SND_SNOTIFICATION
         Case Balloon.NotificationSoundsConst.IconSounds
             PlayIconSound(Icon)
             Exit Sub
@@ -646,7 +646,7 @@ Private Sub PlayNotiSound(ByVal Icon As Integer)
 
     ' Sound failures are ignored, so a bad custom file never stops the balloon.
     Try
-        PlaySound(sSound, 0, 1)
+        PlaySound(sSound, 0, SND_ASYNC)
     Catch
         'Ignorar errores
     End Try
@@ -718,7 +718,7 @@ Private Sub CrearOptButtonsArray()
     Dim obtns As OptButtons
     obtns = pBalloon.NotificationBalloon.OptionButtons
     For iCtr = 0 To obtns.Count - 1
-        AddOptButton((obtns.Item(iCtr).Text), CBool(obtns.Item(iCtr).Enabled), CType(obtns.Item(iCtr).TextColor, System.Drawing.Color))
+        AddOptButton(obtns.Item(iCtr).Text, obtns.Item(iCtr).Enabled, obtns.Item(iCtr).TextColor)
     Next
     obtns = Nothing
 End Sub
@@ -783,7 +783,7 @@ Private Sub ColocarCloseButton()
 
     pctCloseButton = New System.Windows.Forms.PictureBox
     ' The Tag is compared with miCloseBtnOver to choose the hover image.
-    pctCloseButton.Tag = CType(1, Object)
+    pctCloseButton.Tag = 1
 
     pctCloseButton.Size = New System.Drawing.Size(miCloseBtnWidth, miCloseBtnHeight)
 
@@ -829,16 +829,16 @@ Private Sub ColocarTitulo()
         'Si el boton cierre esta habilitado restar su ancho al width del
         'titulo
         If pBalloon.NotificationBalloon.CloseButton Then
-            .Width = CType(.Width - miCloseBtnWidth - 6, Integer)
+            .Width = .Width - miCloseBtnWidth - 6
         End If
         .Text = sTitle
-        .Height = GetWordWrapHeight(sTitle, CType(.Width, Integer), CType(.Font, Font))
+        .Height = GetWordWrapHeight(sTitle, .Width, .Font)
         'Colocar el texto
         iLeft = CType(IIf(mIcon.HasIcon, 23 + mIcon.Size.Width + 6, 23), Integer)
         ' With an icon, the title is bottom-aligned with it and miCurrentY is left unchanged.
         iTop = CType(IIf(mIcon.HasIcon, 23 + mIcon.Size.Height - .Height, 23), Integer)
         .Location = New System.Drawing.Point(iLeft, iTop)
-        If Not mIcon.HasIcon Then miCurrentY = 23 + CType(.Height, Integer) + 6
+        If Not mIcon.HasIcon Then miCurrentY = 23 + .Height + 6
 
     End With
     AddHandler lblTitulo.MouseDown, AddressOf frmNotiBalloon_MouseDown
@@ -863,7 +863,7 @@ Private Sub ColocarText()
         .Width = miBalloonWidth
         .Location = New System.Drawing.Point(iLeft, iTop)
         .Text = sText
-        .Height = GetWordWrapHeight(sText, CType(.Width, Integer), pBalloon.Font)
+        .Height = GetWordWrapHeight(sText, .Width, pBalloon.Font)
         miCurrentY = CType(IIf(miCurrentY = 0, 23, miCurrentY) + .Height + 6, Integer)
     End With
     AddHandler lblText.MouseDown, AddressOf frmNotiBalloon_MouseDown
@@ -890,7 +890,7 @@ Private Sub ColocarComment()
         .Width = miBalloonWidth
         .Location = New System.Drawing.Point(iLeft, iTop)
         .Text = sComment
-        .Height = GetWordWrapHeight(sComment, CType(.Width, Integer), pBalloon.Font)
+        .Height = GetWordWrapHeight(sComment, .Width, pBalloon.Font)
         miCurrentY = CType(IIf(miCurrentY = 0, 23, miCurrentY) + .Height + 6, Integer)
     End With
 
@@ -994,14 +994,14 @@ Private Sub SetCtlFocusProperties()
         marrCtlFocus(iTabIndex - 1).KeyCodeAccess = _
         GetKeyCodeAccess(CType(malblButton(iCtr).Text(), String))
 
-        mapctButton(iCtr).TabIndex = CType(iTabIndex, Integer)
-        mapctButton(iCtr).Tag = CType(iCtr, Integer)
+        mapctButton(iCtr).TabIndex = iTabIndex
+        mapctButton(iCtr).Tag = iCtr
         ' TabStop is off so Windows tab navigation only reaches btnCatchFocus, which handles the
         ' cycling.
         mapctButton(iCtr).tabstop = False
 
-        malblButton(iCtr).TabIndex = CType(iTabIndex, Integer)
-        malblButton(iCtr).Tag = CType(iCtr, Integer)
+        malblButton(iCtr).TabIndex = iTabIndex
+        malblButton(iCtr).Tag = iCtr
     Next iCtr
 
     ReDim Preserve marrCtlFocus(iItems + nOpbuttons - 1)
@@ -1009,15 +1009,15 @@ Private Sub SetCtlFocusProperties()
         iTabIndex = iTabIndex + 1
         marrCtlFocus(iTabIndex - 1).Index = iCont
         marrCtlFocus(iTabIndex - 1).Type = Balloon.ControlType.OptButton
-        marrCtlFocus(iTabIndex - 1).TabIndex = CType(iTabIndex, Integer)
+        marrCtlFocus(iTabIndex - 1).TabIndex = iTabIndex
         marrCtlFocus(iTabIndex - 1).KeyCodeAccess = GetKeyCodeAccess(pBalloon.NotificationBalloon.OptionButtons(iCont).Text)
 
-        mapctOptButton(iCont).TabIndex = CType(iTabIndex, Integer)
-        mapctOptButton(iCont).Tag = CType(iCont, Integer)
+        mapctOptButton(iCont).TabIndex = iTabIndex
+        mapctOptButton(iCont).Tag = iCont
         mapctOptButton(iCont).tabstop = False
 
-        malblOptButton(iCont).TabIndex = CType(iTabIndex, Integer)
-        malblOptButton(iCont).Tag = CType(iCont, Integer)
+        malblOptButton(iCont).TabIndex = iTabIndex
+        malblOptButton(iCont).Tag = iCont
     Next iCont
 
     If pBalloon.NotificationBalloon.TextBox Then
@@ -1025,13 +1025,13 @@ Private Sub SetCtlFocusProperties()
         ReDim Preserve marrCtlFocus(iTabIndex - 1)
         ' For the text box, Index holds its tab index, not a list position; ChangeFocus reaches
         ' txtTextBox directly and never uses it.
-        marrCtlFocus(iTabIndex - 1).Index = CType(iTabIndex, Integer)
+        marrCtlFocus(iTabIndex - 1).Index = iTabIndex
         marrCtlFocus(iTabIndex - 1).Type = Balloon.ControlType.TextBox
-        marrCtlFocus(iTabIndex - 1).TabIndex = CType(iTabIndex, Integer)
+        marrCtlFocus(iTabIndex - 1).TabIndex = iTabIndex
         '"El textbox no tiene key code access"
         marrCtlFocus(iTabIndex - 1).KeyCodeAccess = 0
-        txtTextBox.TabIndex = CType(iTabIndex, Integer)
-        txtTextBox.Tag = CType(iTabIndex, Integer)
+        txtTextBox.TabIndex = iTabIndex
+        txtTextBox.Tag = iTabIndex
         txtTextBox.TabStop = False
         miTabIdxTBox = iTabIndex
     End If
@@ -1094,7 +1094,7 @@ Private Sub SetDefaultButton()
         mbDrawFocus = True
     End If
 
-    ChangeFocus((miCtrlConFoco))
+    ChangeFocus(miCtrlConFoco)
 End Sub
 
 Private Sub SetButtonsImage()
@@ -1102,29 +1102,29 @@ Private Sub SetButtonsImage()
 
     mbitmapButton = pBalloon.ButtonImage
 
-    If mbitmapButton Is Nothing Then mbitmapButton = CType(gResMan.GetObject("Button"), Bitmap)
+    If mbitmapButton Is Nothing Then mbitmapButton = CType(gResMan.GetObject(RESB_BUTTON), Bitmap)
 
     ' Four states are stacked vertically, so one state is a quarter of the bitmap height.
-    miBtnHeight = CType((mbitmapButton.Height / 4), Integer)
-    miBtnWidth = CType(mbitmapButton.Width, Integer)
+    miBtnHeight = CType(mbitmapButton.Height / CANT_BUT_STATES, Integer)
+    miBtnWidth = mbitmapButton.Width
 End Sub
 
 Private Sub SetOptButtonsImage()
     mbitmapOptButton = pBalloon.OptButtonImage
 
-    If mbitmapOptButton Is Nothing Then mbitmapOptButton = CType(gResMan.GetObject("OptButton"), Bitmap)
+    If mbitmapOptButton Is Nothing Then mbitmapOptButton = CType(gResMan.GetObject(RESB_OPTBUTTON), Bitmap)
 
-    miOptBtnHeight = CType(mbitmapOptButton.Height / 4, Integer)
-    miOptBtnWidth = CType(mbitmapOptButton.Width, Integer)
+    miOptBtnHeight = CType(mbitmapOptButton.Height / CANT_BUT_STATES, Integer)
+    miOptBtnWidth = mbitmapOptButton.Width
 End Sub
 
 Private Sub SetCloseButtonImage()
     mbitmapCloseButton = pBalloon.CloseButtonImage
 
-    If mbitmapCloseButton Is Nothing Then mbitmapCloseButton = CType(gResMan.GetObject("CloseButton"), Bitmap)
+    If mbitmapCloseButton Is Nothing Then mbitmapCloseButton = CType(gResMan.GetObject(RESB_CLOSEBUTTON), Bitmap)
 
-    miCloseBtnHeight = CType(mbitmapCloseButton.Height / 4, Integer)
-    miCloseBtnWidth = CType(mbitmapCloseButton.Width, Integer)
+    miCloseBtnHeight = CType(mbitmapCloseButton.Height / CANT_BUT_STATES, Integer)
+    miCloseBtnWidth = mbitmapCloseButton.Width
 End Sub
 
 Private Function GetCantBotones() As Integer
@@ -1195,7 +1195,7 @@ Private Sub SetButtonState(ByVal sender As Object, ByVal State As Balloon.Button
     'Si tiene el foco no se activa
     If miBtnOver = -1 Then Exit Sub
     ' Repeating the same state on the same button would only cause a redundant repaint.
-    If miBtnOver = CType(sender.tag, Integer) And CType(miBtnStateAnt, Balloon.ButtonState) = State Then
+    If miBtnOver = CType(sender.tag, Integer) And miBtnStateAnt = State Then
         Exit Sub
     End If
 
@@ -1232,22 +1232,22 @@ Private Sub ChangeFocus(ByVal iTabIndex As Integer)
 
     With marrCtlFocus(iTabIndex - 1)
         If .Type = Balloon.ControlType.Button Then
-            miCtrlConFoco = CType(.TabIndex, Integer)
+            miCtrlConFoco = .TabIndex
             mapctButton(.Index).focus()
-            miCtrlConFocoAnt = CType(.TabIndex, Integer)
+            miCtrlConFocoAnt = .TabIndex
         ElseIf .Type = Balloon.ControlType.TextBox Then
-            miCtrlConFoco = CType(.TabIndex, Integer)
+            miCtrlConFoco = .TabIndex
             txtTextBox.Focus()
-            miCtrlConFocoAnt = CType(.TabIndex, Integer)
+            miCtrlConFocoAnt = .TabIndex
         ElseIf .Type = Balloon.ControlType.OptButton Then
             If mapctOptButton(.Index).enabled = False Then
                 btnCatchFocus_Enter(Me, New System.EventArgs)
                 Exit Sub
             End If
 
-            miCtrlConFoco = CType(.TabIndex, Integer)
+            miCtrlConFoco = .TabIndex
             mapctOptButton(.Index).focus()
-            miCtrlConFocoAnt = CType(.TabIndex, Integer)
+            miCtrlConFocoAnt = .TabIndex
         End If
     End With
 End Sub
@@ -1259,8 +1259,8 @@ Private Sub SetTimeOut()
     lTime = pBalloon.NotificationBalloon.TimeOut
     tmrTimeOut = New System.Windows.Forms.Timer
     tmrTimeOut.Enabled = True
-    ' The timeout is capped at 65000 ms. A TimeOut of 0 means no timer is created.
-    If lTime > 65000 Then lTime = 65000 '* milsegundos
+    ' The timeout is capped at MAX_TMR_VAL ms. A TimeOut of 0 means no timer is created.
+    If lTime > MAX_TMR_VAL Then lTime = MAX_TMR_VAL '* milsegundos
 
     tmrTimeOut.Interval = lTime
     AddHandler tmrTimeOut.Tick, AddressOf tmrTimeOut_Tick

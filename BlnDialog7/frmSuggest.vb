@@ -22,7 +22,7 @@ Friend Class frmSuggest
 
     ''' <summary>
     ''' Requires pBalloon to be set first. TimeOut is in milliseconds: 0 keeps the suggestion until
-    ''' clicked, and values above 65000 are capped.
+    ''' clicked, and values above MAX_TMR_VAL are capped.
     ''' </summary>
     Public Sub InicializarForm(ByVal IDSuggest As Integer, _
               ByVal TimeOut As Integer)
@@ -33,7 +33,7 @@ Friend Class frmSuggest
         mbitmapRegion = pBalloon.SuggestImage
 
         If mbitmapRegion Is Nothing Then
-            mbitmapRegion = DirectCast(gResMan.GetObject("Suggest"), Bitmap)
+            mbitmapRegion = DirectCast(gResMan.GetObject(RESB_SUGGEST), Bitmap)
         End If
 
         ' The top-left pixel of the image, or of the palette bitmap when one is given, decides
@@ -48,8 +48,8 @@ Friend Class frmSuggest
             tmrTOut.Enabled = False
         Else
             tmrTOut.Enabled = True
-            If TimeOut > 65000 Then
-                TimeOut = 65000
+            If TimeOut > MAX_TMR_VAL Then
+                TimeOut = MAX_TMR_VAL
             End If
             tmrTOut.Interval = TimeOut
         End If
@@ -66,12 +66,12 @@ Friend Class frmSuggest
         ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
 
         Me.Size = New Size(mbitmapRegion.Width, mbitmapRegion.Height)
-        Me.Region = BipmapToRegion(mbitmapRegion, oColorTransparent)
+        Me.Region = BitmapToRegion(mbitmapRegion, oColorTransparent)
         Me.BackgroundImage = mbitmapRegion
         Me.MoveToAgent()
 
         ' Made topmost again after resizing and moving.
-        SetWindowPos(Me.Handle.ToInt32, HWND_TOPMOST, 0, 0, 0, 0, 19)
+        SetWindowPos(Me.Handle.ToInt32, HWND_TOPMOST, 0, 0, 0, 0, SWP_NOSIZE Or SWP_NOMOVE Or SWP_NOACTIVATE)
 
         Select Case pBalloon.ShowEffect
             Case Balloon.ShowEffectsConst.FadeIn, _
@@ -91,7 +91,7 @@ Friend Class frmSuggest
     ''' in a 10-wide row, opaque pixels 3 to 6 add Rectangle(3, row, 4, 1). Returns Nothing if every
     ''' pixel matches or an error occurs.
     ''' </summary>
-    Private Function BipmapToRegion(ByVal _img As Bitmap, _
+    Private Function BitmapToRegion(ByVal _img As Bitmap, _
                                     ByVal _matchColor As Color) As Region
 
         Dim _r, _column, _row As Int32
@@ -312,7 +312,7 @@ Friend Class frmSuggest
         ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
 
         SetWindowPos(Me.Handle.ToInt32, HWND_TOPMOST, _
-                     0, 0, 0, 0, 19)
+                     0, 0, 0, 0, SWP_NOSIZE Or SWP_NOMOVE Or SWP_NOACTIVATE)
 
         Me.Width = mbitmapRegion.Width
         Me.Height = mbitmapRegion.Height

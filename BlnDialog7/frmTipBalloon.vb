@@ -15,9 +15,9 @@ Friend Class frmTipBalloon
     Private miBtnState As Balloon.ButtonState
     Private mLabelPos() As structLabelPos
     Private mbLabelBtnDown As Boolean
-    Private mbAcrivated As Boolean
+    Private mbActivated As Boolean
     Private miSepLinePosY As Integer
-    Private mbShifDown As Boolean
+    Private mbShiftDown As Boolean
     Private mbDrawFocus As Boolean
 
     Private WithEvents lblText As Label = New Label
@@ -55,9 +55,9 @@ Friend Class frmTipBalloon
             tmrTOut.Enabled = False
         Else
             tmrTOut.Enabled = True
-            ' Caps the interval at 65000 ms.
-            If timeOut > 65000 Then
-                timeOut = 65000
+            ' Caps the interval at MAX_TMR_VAL ms.
+            If timeOut > MAX_TMR_VAL Then
+                timeOut = MAX_TMR_VAL
             End If
             tmrTOut.Interval = timeOut
         End If
@@ -90,7 +90,7 @@ Friend Class frmTipBalloon
         SetCtlFocusProperties()
         ' Set only after the focus table is built, so btnCatchFocus_Enter ignores any focus events
         ' raised during setup.
-        mbAcrivated = True
+        mbActivated = True
         'Speech
         SpeakText(text, pBalloon.TextToSpeak, pBalloon.CharPitch, pBalloon.CharSpeed, timeOut = -1)
 
@@ -98,11 +98,11 @@ Friend Class frmTipBalloon
         ShowMe()
     End Sub
     Private Sub ShowMe()
-        If gbLayeresWin Then
+        If gbLayeredWin Then
             ' Opacity starts at 0, so the window only becomes visible after the refresh or the
             ' open effect.
             Me.Opacity = 0
-            ShowWindow(Me.Handle.ToInt32, 4)
+            ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
             If pBalloon.ShowEffect = Balloon.ShowEffectsConst.None Then
                 Me.Refresh()
                 'Seteo La opacidad
@@ -111,7 +111,7 @@ Friend Class frmTipBalloon
                 MakeOpenEffect_SW()
             End If
         Else
-            ShowWindow(Me.Handle.ToInt32, 4)
+            ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
         End If
     End Sub
     ''' <summary>
@@ -128,17 +128,17 @@ Friend Class frmTipBalloon
     Private Sub SetButtonsImage()
         mbitmapButton = pBalloon.ButtonImage
         'Fix para cuando se carga la imagen desde un GIF exportado desde Paint Shop Pro
-        If mbitmapButton Is Nothing Then mbitmapButton = CType(gResMan.GetObject("Button"), System.Drawing.Bitmap)
+        If mbitmapButton Is Nothing Then mbitmapButton = CType(gResMan.GetObject(RESB_BUTTON), System.Drawing.Bitmap)
 
         ' The button bitmap holds four state images stacked vertically, so each one is a quarter
         ' of the height. An 80 px tall image gives 20 px per state.
-        miBtnHeight = CInt(mbitmapButton.Height / 4)
+        miBtnHeight = CInt(mbitmapButton.Height / CANT_BUT_STATES)
         miBtnWidth = mbitmapButton.Width
     End Sub
 
 
     Private Sub SetFonts()
-        Me.ForeColor = CType(pBalloon.ForeColor, Color)
+        Me.ForeColor = pBalloon.ForeColor
     End Sub
     ''' <summary>
     ''' Returns the width of all buttons with 6 px gaps between them. Two 60 px buttons give 66*2-6
@@ -148,15 +148,11 @@ Friend Class frmTipBalloon
         Dim i As Integer
         Dim cantPix As Integer
 
-        Dim res As Integer
-
-
         If miBtnCant <> 0 Then
             For i = 1 To miBtnCant
                 cantPix = (miBtnWidth + 6) + cantPix
             Next i
-            res = cantPix - 6
-            Return res
+            Return cantPix - 6
         End If
     End Function
 
@@ -198,7 +194,7 @@ Friend Class frmTipBalloon
         Controls.Add(lblCheckBox)
 
         ' The label starts after the 13 px box and a 6 px gap, at x 42.
-        posX = CType(23 + chkCheckBox.Width + 6, Integer)
+        posX = 23 + chkCheckBox.Width + 6
         posY = CType(IIf(miCurrentY = 0, 23, miCurrentY), Integer)
 
         ' The width is reduced so the label's right edge lines up with the text label.
@@ -258,7 +254,7 @@ Friend Class frmTipBalloon
             If Strings.Left(tempStr, 1) <> ";" Then tempStr = ";" & tempStr
             If Strings.Right(tempStr, 1) <> ";" Then tempStr = tempStr & ";"
 
-            For i = 1 To CType(NumBoton, Integer)
+            For i = 1 To NumBoton
                 pos1 = InStr(pos1 + 1, tempStr, ";")
             Next i
             pos2 = InStr(pos1 + 1, tempStr, ";")
@@ -295,15 +291,15 @@ Friend Class frmTipBalloon
 
         If miBtnOver = -1 Then Exit Sub
         ' Solo hace algo si ha cambiado el estado del control
-        If miBtnOver = CInt(sender.tag) And miBtnStateAnt = CInt(State) Then Exit Sub
+        If miBtnOver = CInt(sender.tag) And miBtnStateAnt = State Then Exit Sub
 
         miBtnState = State
 
         ' Selects the row of the stacked button image. With 20 px per state, state value 2 starts
         ' at y 40.
-        miBtnStateTop = CInt(State) * miBtnHeight
+        miBtnStateTop = State * miBtnHeight
         mapctButton.Item(CInt(sender.tag)).invalidate()
-        miBtnStateAnt = CInt(State)
+        miBtnStateAnt = State
     End Sub
     Private Sub SetCtlFocusProperties()
         Dim i As Integer
@@ -461,7 +457,7 @@ Friend Class frmTipBalloon
         Dim iButton As Integer
         iButton = CInt(sender.tag)
 
-        If BackgroundImage Is Nothing = False Then
+        If Not BackgroundImage Is Nothing Then
             ' Copies the form background behind the button area first, so the transparent parts of
             ' the button image blend with the balloon.
             e.Graphics.DrawImage(BackgroundImage, 0.0F, 0.0F, New RectangleF(CSng(mapctButton.Item(iButton).left), CSng(mapctButton.Item(iButton).top), miBtnWidth, miBtnHeight), GraphicsUnit.Pixel)
@@ -561,12 +557,12 @@ Friend Class frmTipBalloon
 
     Private Sub frmTipBalloon_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         ' The Shift state is kept so btnCatchFocus_Enter knows which direction to move.
-        mbShifDown = e.Shift
+        mbShiftDown = e.Shift
     End Sub
     Private Sub frmTipBalloon_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim i As Integer
         ' Atrapa el foco
-        mbShifDown = e.Shift
+        mbShiftDown = e.Shift
 
         If marrCtlFocus.GetLength(0) = 0 Then Exit Sub
 
@@ -610,8 +606,8 @@ Friend Class frmTipBalloon
     ''' the next entry (previous with Shift), wrapping within 1..marrCtlFocus length.
     ''' </summary>
     Private Sub btnCatchFocus_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCatchFocus.Enter
-        If mbAcrivated = False Then Exit Sub
-        If mbShifDown = True Then
+        If mbActivated = False Then Exit Sub
+        If mbShiftDown = True Then
             miCtrlConFoco = miCtrlConFoco - 1
             If miCtrlConFoco = 0 Then
                 miCtrlConFoco = marrCtlFocus.GetLength(0)

@@ -10,7 +10,7 @@ Imports System.Windows.Forms.Design
 Friend Class AboutVEditor
     Inherits System.Drawing.Design.UITypeEditor
 
-    Private medsvrAStyle As IWindowsFormsEditorService
+    Private medsvrAbout As IWindowsFormsEditorService
 
     Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, _
                                         ByVal provider As IServiceProvider, _
@@ -21,10 +21,10 @@ Friend Class AboutVEditor
         If Not context Is Nothing AndAlso _
             Not context.Instance Is Nothing AndAlso _
             Not provider Is Nothing Then
-            medsvrAStyle = CType(provider.GetService( _
+            medsvrAbout = CType(provider.GetService( _
             GetType(IWindowsFormsEditorService)),  _
             IWindowsFormsEditorService)
-            If Not medsvrAStyle Is Nothing Then
+            If Not medsvrAbout Is Nothing Then
                 ' The form opens only when the host supplies an editor service, so nothing is
                 ' shown outside a designer.
                 AboutFrm = New BlnDialogW7.frmTrialInfo(True)
@@ -52,8 +52,8 @@ Friend Class AboutVEditor
 
     Private Sub ValueChanged(ByVal sender As Object, _
                             ByVal e As EventArgs)
-        If Not medsvrAStyle Is Nothing Then
-            medsvrAStyle.CloseDropDown()
+        If Not medsvrAbout Is Nothing Then
+            medsvrAbout.CloseDropDown()
         End If
     End Sub
 

@@ -1248,7 +1248,7 @@ Public Class Balloon
         SecurityPermission.RevertAssert()
     End Sub
 
-    Friend Sub RaiseFrmBlnTexBoxKeyPress(ByVal ID As Integer, ByVal KeyChar As String)
+    Friend Sub RaiseFrmBlnTextBoxKeyPress(ByVal ID As Integer, ByVal KeyChar As String)
         Dim oDummyPS As New SecurityPermission(SecurityPermissionFlag.UnmanagedCode)
         oDummyPS.Assert()
         RaiseEvent OnFrmBlnTextBoxKeyPress(ID, KeyChar)
@@ -1260,7 +1260,7 @@ Public Class Balloon
 
     Private Sub CheckLayeredWindows()
         Dim ver As Version = System.Windows.Forms.OSFeature.Feature.GetVersionPresent(OSFeature.LayeredWindows)
-        gbLayeresWin = Not (ver Is Nothing)
+        gbLayeredWin = Not (ver Is Nothing)
     End Sub
 
 #Region "Functions for create dinamically the color scheme"

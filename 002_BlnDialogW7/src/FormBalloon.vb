@@ -27,7 +27,7 @@ Public Class FormBalloon
     ''' The other defaults are no icon, no separator line, no text box and ID 0.
     ''' </summary>
     Private miIcon As Balloon.MessageBalloonIcon = Balloon.MessageBalloonIcon.None
-    Private miDefaulButton As Balloon.MessageBalloonDefaultButton
+    Private miDefaultButton As Balloon.MessageBalloonDefaultButton
 
     Private miID As Integer = 0
     Private miTBoxEnterAction As Balloon.TextBoxEnterActionConst
@@ -57,10 +57,10 @@ Public Class FormBalloon
 
     Public Property DefaultButton() As Balloon.MessageBalloonDefaultButton
         Get
-            Return miDefaulButton
+            Return miDefaultButton
         End Get
         Set(ByVal Value As Balloon.MessageBalloonDefaultButton)
-            miDefaulButton = Value
+            miDefaultButton = Value
         End Set
     End Property
 

@@ -6,7 +6,7 @@ Public Class NotificationBalloon
     Inherits FormBalloon
 
     Private mbCloseButton As Boolean = False
-    Private mpointArroyPoint As System.Drawing.Point
+    Private mpointArrowPoint As System.Drawing.Point
     Private miTimeOut As Integer = 0
 
     Public Sub New()
@@ -24,10 +24,10 @@ Public Class NotificationBalloon
 
     Public Property ArrowPoint() As System.Drawing.Point
         Get
-            Return mpointArroyPoint
+            Return mpointArrowPoint
         End Get
         Set(ByVal Value As System.Drawing.Point)
-            mpointArroyPoint = Value
+            mpointArrowPoint = Value
         End Set
     End Property
 
@@ -45,6 +45,6 @@ Public Class NotificationBalloon
     ''' both coordinates in one call.
     ''' </summary>
     Public Sub SetArrowPoint(ByVal X As Integer, ByVal Y As Integer)
-        mpointArroyPoint = New System.Drawing.Point(X, Y)
+        mpointArrowPoint = New System.Drawing.Point(X, Y)
     End Sub
 End Class

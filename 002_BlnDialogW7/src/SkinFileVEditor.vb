@@ -9,7 +9,7 @@ Imports System.Windows.Forms.Design
 Friend Class SkinFileVEditor
     Inherits System.Drawing.Design.UITypeEditor
 
-    Private medsvrAStyle As IWindowsFormsEditorService
+    Private medsvrSkinFile As IWindowsFormsEditorService
     Private Const DLGSKINFILTER As String = "BalloonDialog skins (*.bds)|*.bds"
     Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, _
                                         ByVal provider As IServiceProvider, _
@@ -22,10 +22,10 @@ Friend Class SkinFileVEditor
         If Not context Is Nothing AndAlso _
             Not context.Instance Is Nothing AndAlso _
             Not provider Is Nothing Then
-            medsvrAStyle = CType(provider.GetService( _
+            medsvrSkinFile = CType(provider.GetService( _
             GetType(IWindowsFormsEditorService)),  _
             IWindowsFormsEditorService)
-            If Not medsvrAStyle Is Nothing Then
+            If Not medsvrSkinFile Is Nothing Then
                 dlgSkinFile = New System.Windows.Forms.OpenFileDialog
                 With dlgSkinFile
                     .Filter = DLGSKINFILTER
@@ -63,8 +63,8 @@ Friend Class SkinFileVEditor
 
     Private Sub ValueChanged(ByVal sender As Object, _
                             ByVal e As EventArgs)
-        If Not medsvrAStyle Is Nothing Then
-            medsvrAStyle.CloseDropDown()
+        If Not medsvrSkinFile Is Nothing Then
+            medsvrSkinFile.CloseDropDown()
         End If
     End Sub
 

@@ -20,9 +20,9 @@ Partial Friend Class frmBalloon
 
     Private mLabelPos() As structLabelPos
     Private mbLabelBtnDown As Boolean
-    Private mbAcrivated As Boolean
+    Private mbActivated As Boolean
     Private miSepLinePosY As Integer
-    Private mbShifDown As Boolean
+    Private mbShiftDown As Boolean
     Private mbDrawFocus As Boolean
 
     Private miTabIdxTBox As Integer
@@ -111,7 +111,7 @@ Partial Friend Class frmBalloon
     End Sub
 
     Private Sub ShowMe()
-        If gbLayeresWin Then
+        If gbLayeredWin Then
 
             ' With no show effect, the window is shown fully transparent without activation (4 is
             ' SW_SHOWNOACTIVATE), painted, and hidden again. Visible must be False again before
@@ -707,14 +707,14 @@ Partial Friend Class frmBalloon
     End Sub
 
     Private Sub frmBalloon_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
-        mbShifDown = e.Shift
+        mbShiftDown = e.Shift
     End Sub
 
     Private Sub frmBalloon_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         Dim Tipo As Balloon.ControlType
 
-        mbShifDown = e.Shift
+        mbShiftDown = e.Shift
 
         If e.KeyCode = Keys.Enter Then
 
@@ -784,7 +784,7 @@ Partial Friend Class frmBalloon
 
         ' Focus goes to btnCatchFocus while the form is first shown. Exiting here keeps that from
         ' counting as a Tab step.
-        If mbAcrivated = False Then
+        If mbActivated = False Then
             'el dotnet asigna el foco al btnCatchFocus en el nuevo thread,
             'si salgo antes porque no se activo entonces la proxima vez que se active
             'va a tener el foco, si no hago esto, cada vez que se active el frm, el foco
@@ -795,7 +795,7 @@ Partial Friend Class frmBalloon
 
         ' Shift held, as tracked by KeyDown/KeyUp, moves backwards. Both directions wrap around
         ' the ring.
-        If mbShifDown Then
+        If mbShiftDown Then
             miCtrlConFoco = miCtrlConFoco - 1
             If miCtrlConFoco = 0 Then miCtrlConFoco = marrCtlFocus.GetLength(0)
         Else
@@ -814,7 +814,7 @@ Partial Friend Class frmBalloon
 
         ' Only the first activation sets the initial focus. Later activations keep whatever focus
         ' the user left.
-        If mbAcrivated Then
+        If mbActivated Then
             'el dotnet asigna el foco al btnCatchFocus en el nuevo thread
             Exit Sub
         End If
@@ -824,7 +824,7 @@ Partial Friend Class frmBalloon
         End If
 
         ChangeFocus(miCtrlConFoco)
-        mbAcrivated = True
+        mbActivated = True
 
     End Sub
 

@@ -78,7 +78,7 @@ Friend Module modGeneral
     Friend Const MAX_TMR_VAL As Integer = 65000
 
     'Indica si estoy dentro de un objeto Layerwindow o un control normal de usuario
-    Friend gbLayeresWin As Boolean
+    Friend gbLayeredWin As Boolean
 
 #End Region
 
