@@ -17,7 +17,7 @@ Friend Class ArrowStyleVEditor
             ByVal value As Object) As Object
 
         Dim ctlAStyleVControl As ArrowStyleVEditorCtrl
-        Dim miValue As BlnDialogW7.Balloon.ArrowStyleConst
+        Dim lArrowStyle As BlnDialogW7.Balloon.ArrowStyleConst
 
         If Not context Is Nothing AndAlso _
             Not context.Instance Is Nothing AndAlso _
@@ -35,23 +35,23 @@ Friend Class ArrowStyleVEditor
                 ' integer value before it seeds the control.
                 ctlAStyleVControl.SetActualValue(CType(value, Integer))
                 medsvrAStyle.DropDownControl(ctlAStyleVControl)
-                ' An index outside 0 to 2, or a missing editor service, leaves miValue at its
+                ' An index outside 0 to 2, or a missing editor service, leaves lArrowStyle at its
                 ' default enum value. That default is returned in place of the incoming value.
                 Select Case ctlAStyleVControl.miEditorValue
                     Case 0
                         'MSAGENT
-                        miValue = BlnDialogW7.Balloon.ArrowStyleConst.MSAgent
+                        lArrowStyle = BlnDialogW7.Balloon.ArrowStyleConst.MSAgent
                     Case 1
-                        miValue = BlnDialogW7.Balloon.ArrowStyleConst.MSOffice
+                        lArrowStyle = BlnDialogW7.Balloon.ArrowStyleConst.MSOffice
                     Case 2
-                        miValue = BlnDialogW7.Balloon.ArrowStyleConst.MSWindowsXP
+                        lArrowStyle = BlnDialogW7.Balloon.ArrowStyleConst.MSWindowsXP
                 End Select
                 RemoveHandler ctlAStyleVControl.ValueChanged, AddressOf ValueChanged
                 ctlAStyleVControl.Dispose()
             End If
         End If
 
-        Return miValue
+        Return lArrowStyle
 
     End Function
 

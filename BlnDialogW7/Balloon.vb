@@ -183,7 +183,7 @@ Public Class Balloon
 
     'Behavior Properties - Private vars
     Friend moCharacterObj As Object
-    Private bytBalloonWidth As Integer
+    Private intBalloonWidth As Integer
     Private bUserMove As Boolean
     Private objBackColor As Color
     Private objBorderColor As Color
@@ -203,9 +203,9 @@ Public Class Balloon
     Private bDrawFocus As Boolean
     Private strBtnCaptions As String
     Private objFont As Font
-    Private bytIconSize As IconSizeConst
-    Private bytIconType As IconTypeConst
-    Private bytBalloonHeight As Integer
+    Private intIconSize As IconSizeConst
+    Private intIconType As IconTypeConst
+    Private intBalloonHeight As Integer
     Private objForeColor As Color
     Private iOffsetX As Integer
     Private iOffsetY As Integer
@@ -268,7 +268,7 @@ Public Class Balloon
     Public Sub New()
         MyBase.New()
         Try
-            gResMan = New System.Resources.ResourceManager("BlnDialogW7.Resources", Me.GetType().Assembly)
+            gResMan = New System.Resources.ResourceManager(RESFILE_IMAGES, Me.GetType().Assembly)
             licWinforms = System.ComponentModel.LicenseManager.Validate(GetType(Balloon), Me)
         Catch exc As LicenseException
             Dim frmT As New frmTrialInfo(False)
@@ -588,10 +588,10 @@ Public Class Balloon
     DefaultValueAttribute(GetType(IconTypeConst), "DefaultSystem")> _
     Public Property IconType() As IconTypeConst Implements IBalloonCOMIncoming.IconType
         Get
-            Return bytIconType
+            Return intIconType
         End Get
         Set(ByVal Value As IconTypeConst)
-            bytIconType = Value
+            intIconType = Value
         End Set
     End Property
 
@@ -600,10 +600,10 @@ Public Class Balloon
     DefaultValueAttribute(GetType(IconSizeConst), "Normal_32x32px")> _
     Public Property IconSize() As IconSizeConst Implements IBalloonCOMIncoming.IconSize
         Get
-            Return bytIconSize
+            Return intIconSize
         End Get
         Set(ByVal Value As IconSizeConst)
-            bytIconSize = Value
+            intIconSize = Value
         End Set
     End Property
 
@@ -612,10 +612,10 @@ Public Class Balloon
     DescriptionAttribute("The internal width of the balloon.")> _
     Public Property BalloonWidth() As Integer Implements IBalloonCOMIncoming.BalloonWidth
         Get
-            Return bytBalloonWidth
+            Return intBalloonWidth
         End Get
         Set(ByVal Value As Integer)
-            bytBalloonWidth = Value
+            intBalloonWidth = Value
         End Set
     End Property
 
@@ -623,10 +623,10 @@ Public Class Balloon
     'We don't expose these properties because they are automatically calculated.
     Friend Property BalloonHeight() As Integer
         Get
-            Return bytBalloonHeight
+            Return intBalloonHeight
         End Get
         Set(ByVal Value As Integer)
-            bytBalloonHeight = Value
+            intBalloonHeight = Value
         End Set
     End Property
 
@@ -987,22 +987,21 @@ Public Class Balloon
     ByVal icon As MessageBalloonIcon, ByVal x As Integer, ByVal y As Integer) Implements IBalloonCOMIncoming.ShowQuickNotification
 
         'Create a new notiBalloon.
-        notiBalloon = Nothing
         notiBalloon = New NotificationBalloon()
-        Dim sz As IconSizeConst = bytIconSize
+        Dim sz As IconSizeConst = intIconSize
         notiBalloon.ID = -1
         notiBalloon.Text = text
         notiBalloon.Caption = caption
         notiBalloon.CloseButton = True
         notiBalloon.Icon = icon
-        bytIconSize = IconSizeConst.Small_16x16px
+        intIconSize = IconSizeConst.Small_16x16px
         notiBalloon.ArrowPoint = New Point(x, y)
 
         'Show the notification.
         ShowNotificationBalloon()
 
         'Reset the IconSize to the original value.
-        bytIconSize = sz
+        intIconSize = sz
     End Sub
 
     Public Sub ResetNotificationBalloon() Implements IBalloonCOMIncoming.ResetNotificationBalloon
@@ -1097,7 +1096,7 @@ Public Class Balloon
 
         Try
             'BehaviorProperties
-            bytBalloonWidth = 200
+            intBalloonWidth = 200
             bUserMove = False
             objBackColor = Color.FromArgb(&HFF, &HFF, &HE1)
             objBorderColor = System.Drawing.Color.Black
@@ -1106,15 +1105,15 @@ Public Class Balloon
             objFocusFrameColor = System.Drawing.Color.Gray
             intFocusOBtnFrameStyle = FocusOBtnFrameStyleConst.MSOffice
             intArrowPos = ArrowPosition.Automatic
-            objButtonImage = DirectCast(gResMan.GetObject("Button"), System.Drawing.Bitmap)
-            objOptButtonImage = DirectCast(gResMan.GetObject("OptButton"), System.Drawing.Bitmap)
-            objCloseButtonImage = CType(gResMan.GetObject("CloseButton"), System.Drawing.Bitmap)
-            objSuggestImage = CType(gResMan.GetObject("Suggest"), System.Drawing.Bitmap)
+            objButtonImage = DirectCast(gResMan.GetObject(RESB_BUTTON), System.Drawing.Bitmap)
+            objOptButtonImage = DirectCast(gResMan.GetObject(RESB_OPTBUTTON), System.Drawing.Bitmap)
+            objCloseButtonImage = CType(gResMan.GetObject(RESB_CLOSEBUTTON), System.Drawing.Bitmap)
+            objSuggestImage = CType(gResMan.GetObject(RESB_SUGGEST), System.Drawing.Bitmap)
             objBackGroundImage = Nothing
             objCustomIcon = Nothing
             objCustomSysIcon = Nothing
             bDrawFocus = True
-            strBtnCaptions = gResMan.GetString("ButtonCaptions")
+            strBtnCaptions = gResMan.GetString(RESS_BTMCAPTIONS)
             objFont = New Font("Verdana", 8.25!)
             objForeColor = System.Drawing.Color.Black
             iOffsetX = 0
@@ -1124,8 +1123,8 @@ Public Class Balloon
             iAgentObjectType = AgentObjectTypeConst.IAgentCtlCharacterEx
             miCharWidth = 128
             intArrowStyle = ArrowStyleConst.MSOffice
-            bytIconSize = IconSizeConst.Normal_32x32px
-            bytIconType = IconTypeConst.DefaultSystem
+            intIconSize = IconSizeConst.Normal_32x32px
+            intIconType = IconTypeConst.DefaultSystem
             iNotiOrientation = NotiOrientationConst.UpLeft
             iShowEffect = ShowEffectsConst.None
 
@@ -1149,7 +1148,7 @@ Public Class Balloon
             bStopAniOnClose = True
 
             'Behavior property
-            TransparencyKeyPalette = CType(gResMan.GetObject("TranspPalette"), System.Drawing.Bitmap)
+            TransparencyKeyPalette = CType(gResMan.GetObject(RESB_TRANSPPALETTE), System.Drawing.Bitmap)
         Catch exc As Exception
             Throw New BalloonDialogException(exc.Message, exc.InnerException)
         End Try
@@ -1194,7 +1193,7 @@ Public Class Balloon
         miVisibleBalloon = VisibleBalloonConst.NoneVisible
     End Sub
 
-#Region "Public Methods - Custom Fomrs"
+#Region "Public Methods - Custom Forms"
 
     Public Sub SetRequestComplete(ByVal Request As Object) Implements IBalloonCOMIncoming.SetRequestComplete
         If moRequestSpeak Is Request Then
@@ -1385,9 +1384,9 @@ Public Class Balloon
                 ElseIf key = "BackGroundStyle" Then
                     iBackGroundStyle = dict.Value
                 ElseIf key = "IconType" Then
-                    bytIconType = dict.Value
+                    intIconType = dict.Value
                 ElseIf key = "IconSize" Then
-                    bytIconSize = dict.Value
+                    intIconSize = dict.Value
                 ElseIf key = "FontSize" Then
                     sz = dict.Value
                 ElseIf key = "Font" Then

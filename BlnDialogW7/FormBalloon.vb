@@ -22,7 +22,7 @@ Public Class FormBalloon
     ''' Starts at 2 lines. TextBoxLines accepts any integer, including zero or a negative
     ''' number.
     ''' </summary>
-    Private miTextBoxLines As Integer = 2
+    Private miTextBoxLines As Integer = DEFAULT_TBLINES
     ''' <summary>
     ''' The other defaults are no icon, no separator line, no text box and ID 0.
     ''' </summary>

@@ -17,7 +17,7 @@ Friend Class SkinFileVEditor
 
         Dim dlgSkinFile As System.Windows.Forms.OpenFileDialog
         ' Starts from the current value, so the property keeps it when no file is chosen.
-        Dim msDlgReturn As String = CType(value, String)
+        Dim lsSkinFileName As String = CType(value, String)
 
         If Not context Is Nothing AndAlso _
             Not context.Instance Is Nothing AndAlso _
@@ -36,7 +36,7 @@ Friend Class SkinFileVEditor
                     ' Visual Basic treats Nothing as an empty string in this comparison. A
                     ' cancelled dialog leaves FileName empty, so the previous path is kept.
                     If .FileName <> Nothing Then
-                        msDlgReturn = .FileName
+                        lsSkinFileName = .FileName
 
                     End If
 
@@ -45,7 +45,7 @@ Friend Class SkinFileVEditor
             End If
         End If
 
-        Return msDlgReturn
+        Return lsSkinFileName
 
     End Function
 

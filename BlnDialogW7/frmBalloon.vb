@@ -118,7 +118,7 @@ Partial Friend Class frmBalloon
             ' ShowDialog, which refuses a form that is already visible.
             If pBalloon.ShowEffect = Balloon.ShowEffectsConst.None Then
                 Me.Opacity = 0
-                ShowWindow(Me.Handle.ToInt32, 4)
+                ShowWindow(Me.Handle.ToInt32, SW_SHOWNOACTIVATE)
                 Me.Refresh()
                 Me.Visible = False
 
@@ -340,12 +340,12 @@ Partial Friend Class frmBalloon
         mbitmapButton = pBalloon.ButtonImage
 
         If mbitmapButton Is Nothing Then
-            mbitmapButton = CType(gResMan.GetObject("Button"), Bitmap)
+            mbitmapButton = CType(gResMan.GetObject(RESB_BUTTON), Bitmap)
         End If
 
         ' The button bitmap is a vertical strip of 4 equal state images. For example, 92 pixels
         ' high gives 23 per state. SetButtonState selects a state with State * miBtnHeight.
-        miBtnHeight = mbitmapButton.Height / 4 '4 estados
+        miBtnHeight = mbitmapButton.Height / CANT_BUT_STATES
         miBtnWidth = mbitmapButton.Width
 
     End Sub
@@ -575,7 +575,7 @@ Partial Friend Class frmBalloon
         If miBtnOver = sender.tag And miBtnStateAnt = State Then Exit Sub
 
         miBtnState = State
-        miBtnStateTop = CType(State, Integer) * miBtnHeight
+        miBtnStateTop = State * miBtnHeight
         mapctButton(sender.tag).invalidate()
 
 
@@ -839,7 +839,7 @@ Partial Friend Class frmBalloon
             e.Graphics.DrawImage _
             (Me.BackgroundImage, _
             0, 0, _
-            New RectangleF(CType(mapctButton(indexBoton).left, Single), CType(mapctButton(indexBoton).top, Single), CType(miBtnWidth, Single), CType(miBtnHeight, Single)), _
+            New RectangleF(CType(mapctButton(indexBoton).left, Single), CType(mapctButton(indexBoton).top, Single), miBtnWidth, miBtnHeight), _
             GraphicsUnit.Pixel)
         End If
 

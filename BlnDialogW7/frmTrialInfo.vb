@@ -32,15 +32,15 @@ Friend Class frmTrialInfo
 
     Private Sub lnklSupport_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnklSupport.LinkClicked
         ' The label's text is the mail address, so changing it changes the recipient.
-        CType(New System.Diagnostics.Process, System.Diagnostics.Process).Start("mailto:" & sender.text)
+        System.Diagnostics.Process.Start("mailto:" & sender.text)
         Me.Close()
     End Sub
     Private Sub lnklWebSite_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnklWebSite.LinkClicked
-        CType(New System.Diagnostics.Process, System.Diagnostics.Process).Start(sender.text)
+        System.Diagnostics.Process.Start(sender.text)
         Me.Close()
     End Sub
     Private Sub lnklRegister_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnklRegister.LinkClicked
-        CType(New System.Diagnostics.Process, System.Diagnostics.Process).Start(sender.text)
+        System.Diagnostics.Process.Start(sender.text)
         Me.Close()
     End Sub
 
