@@ -58,10 +58,7 @@ Public Class frmRegister
 
     Private Sub lnklWebReg_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnklWebReg.LinkClicked
 
-        With New Process
-            .Start(sender.Text)
-            .Dispose()
-        End With
+        Process.Start(sender.Text)
 
     End Sub
 
