@@ -233,7 +233,7 @@ Public Class Form1
 		msCaption = "BalloonDialog advantages"
 		' ButtonsCaptions is seven captions split by semicolons, in the order
 		' Ok;Cancel;Abort;Retry;Ignore;Yes;No, with & marking the access key. Here the OK button
-		' reads "Of course", but Message still returns blnOK for it.
+		' reads "Of course", but Message still returns MessageBalloonResult.OK for it.
 		Balloon1.ButtonsCaptions = "&Of course;&No way;&Abort;&Retry;&Ignore;&Yes;&No"
 
 		mnRtn = Balloon1.Message(msText, msCaption, MessageBalloonButtons.OKCancel, MessageBalloonIcon.IcoInformation)
@@ -379,7 +379,7 @@ Public Class Form1
 		TextBox1.SelectionLength = TextBox1.Text.Length
 		TextBox1.Focus()
 		msText = "This is a TipBalloon. Note that the application doesn't lose the focus and the user can continue working. Click inside to close it."
-		Balloon1.TipBalloon(msText, 1, MessageBalloonButtons.OK)
+		Balloon1.TipBalloon(msText, 1, 0)
 	End Sub
 
 	Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
@@ -412,11 +412,11 @@ Public Class Form1
 		msText = "With these two properties, you can modify the distance between the balloon and the character." + vbCrLf + "Click the button to see the changes."
 		msCaption = "OffsetX and OffsetY properties"
 		' The second Message uses the new offsets. Both are set back to 0 after it returns.
-		Balloon1.Message(msText, msCaption, 0)
+		Balloon1.Message(msText, msCaption, MessageBalloonButtons.OK)
 		Balloon1.BalloonDistanceX = 30
 		Balloon1.BalloonDistanceY = 30
 		msText = "The balloon is farther than before." + vbCrLf + "You can use positive values to move away it or negatives values to bring near it."
-		Balloon1.Message(msText, msCaption, 0)
+		Balloon1.Message(msText, msCaption, MessageBalloonButtons.OK)
 		'reset:
 		Balloon1.BalloonDistanceX = 0
 		Balloon1.BalloonDistanceY = 0
@@ -425,7 +425,7 @@ Public Class Form1
 	Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
 		msText = "You can change the arrow style to MSAgent, Office or Windows XP. Now I have the Windows XP style."
 		Balloon1.ArrowStyle = BlnDialog7.Balloon.ArrowStyleConst.MSWindowsXP
-		Balloon1.TipBalloon(msText, 4, MessageBalloonButtons.OK)
+		Balloon1.TipBalloon(msText, 4, 0)
 	End Sub
 
 	Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button20.Click
@@ -433,9 +433,9 @@ Public Class Form1
 		' Both sounds are set back to None at the end, whatever they were before.
 		Balloon1.IconExclamationSound = BlnDialog7.Balloon.IconSoundsConst.SystemSound
 		Balloon1.IconInformationSound = BlnDialog7.Balloon.IconSoundsConst.SystemSound
-		Balloon1.Message(msText, "System sounds", 0, MessageBalloonIcon.IcoInformation)
+		Balloon1.Message(msText, "System sounds", MessageBalloonButtons.OK, MessageBalloonIcon.IcoInformation)
 		msText = "This is the system sound for the Exclamation icon."
-		Balloon1.Message(msText, "System sounds", 0, MessageBalloonIcon.IcoExclamation)
+		Balloon1.Message(msText, "System sounds", MessageBalloonButtons.OK, MessageBalloonIcon.IcoExclamation)
 		'reset:
 		Balloon1.IconExclamationSound = BlnDialog7.Balloon.IconSoundsConst.None
 		Balloon1.IconInformationSound = BlnDialog7.Balloon.IconSoundsConst.None
@@ -488,7 +488,7 @@ Public Class Form1
 		Balloon1.NotiOrientation = BlnDialog7.Balloon.NotiOrientationConst.DownRight
 
 		' Left and Top are the form's screen position, so the arrow points just inside the form's
-		' top-left corner. NotiOrientation stays BottomRightToLeft after this handler; only
+		' top-left corner. NotiOrientation stays DownRight after this handler; only
 		' ShowEffect is put back.
 		Balloon1.ShowQuickNotification(msText, msCaption, MessageBalloonIcon.None, New Point(Left + 5, Top + 21))
 
@@ -583,8 +583,8 @@ Public Class Form1
 		Balloon1.ButtonsCaptions = "&Ok;&Cancel;&Abort;&Retry;&Ignore;&Yes;&Default"
 		msText = "Now, you can set the default button."
 		msCaption = "Default button"
-		' Only the seventh caption changed, so the No button reads "Default". With blnYESNOCANCEL,
-		' blnSecond makes that button the default.
+		' Only the seventh caption changed, so the No button reads "Default". With YesNoCancel,
+		' Button2 makes that button the default.
 		Balloon1.Message(msText, msCaption, MessageBalloonButtons.YesNoCancel, MessageBalloonIcon.IcoExclamation, MessageBalloonDefaultButton.Button2)
 		'reset:
 		Balloon1.BackgroundImage = Nothing
@@ -692,7 +692,7 @@ Public Class Form1
 		Dim pt As New Point(Left + 5, Top + 21)
 		Balloon1.BackgroundImage = PictureBox9.Image
 		Balloon1.BackGroundStyle = Balloon.BackGroundStyleConst.Stretch
-		Balloon1.BalloonIt(New frmCustom2, 0, pt)
+		Balloon1.BalloonIt(New frmCustom2, False, pt)
 		Balloon1.BackgroundImage = Nothing 'reset
 	End Sub
 
@@ -702,7 +702,7 @@ Public Class Form1
 		Balloon1.BackGroundStyle = Balloon.BackGroundStyleConst.UpLeftCorner
 		Balloon1.BackColor = Color.White
 		Balloon1.NotiOrientation = Balloon.NotiOrientationConst.DownRight
-		Balloon1.BalloonIt(New frmCustom3, 0, pt)
+		Balloon1.BalloonIt(New frmCustom3, False, pt)
 		Balloon1.ResetProperties()
 	End Sub
 

@@ -19,20 +19,20 @@ Public Class frmCustom2
         Me.Close()
     End Sub
 
-    Private Sub frmCustom1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+    Private Sub frmCustom2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         If mbDrawFocus Then
             Dim dash() As Single = {3, 3}
-            Dim redPen As New Pen(Color.Silver)
-            redPen.EndCap = Drawing2D.LineCap.Flat
-            redPen.StartCap = Drawing2D.LineCap.Flat
-            redPen.DashPattern = dash
-            redPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Custom
-            redPen.Width = 1
+            Dim focusPen As New Pen(Color.Silver)
+            focusPen.EndCap = Drawing2D.LineCap.Flat
+            focusPen.StartCap = Drawing2D.LineCap.Flat
+            focusPen.DashPattern = dash
+            focusPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Custom
+            focusPen.Width = 1
             ' A 1-pixel pen on a (Width+1) x (Height+1) rectangle traces the pixel ring just
             ' outside the label. For the label at (40,224) sized 186x14, that ring runs from
             ' (39,223) to (226,238).
-            e.Graphics.DrawRectangle(redPen, lblOptButton1.Left - 1, lblOptButton1.Top - 1, lblOptButton1.Width + 1, lblOptButton1.Height + 1)
-            redPen.Dispose()
+            e.Graphics.DrawRectangle(focusPen, lblOptButton1.Left - 1, lblOptButton1.Top - 1, lblOptButton1.Width + 1, lblOptButton1.Height + 1)
+            focusPen.Dispose()
         End If
     End Sub
 

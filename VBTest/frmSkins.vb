@@ -6,7 +6,7 @@ Public Class frmSkins
     Private msText As String
     Private msCaption As String
 
-    Private Sub frmSpeak_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+    Private Sub frmSkins_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
 
         ' Bln is shared through modCharacter, so this window calls ResetProperties on it when it
         ' closes.
@@ -46,10 +46,9 @@ Public Class frmSkins
 
     Private Sub lnklSMakerSite_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnklSMakerSite.LinkClicked
 
-        Dim oNavigator As New Process
         ' The link's own text is used as the address, so changing lnklSMakerSite.Text also changes
         ' the page that opens.
-        oNavigator.Start(sender.text)
+        Process.Start(sender.text)
 
     End Sub
 
@@ -57,7 +56,7 @@ Public Class frmSkins
 
         msText = "This is an example of a simple BalloonDialog with caption and icon."
         msCaption = "BalloonDialog example"
-        modCharacter.Bln.Message(msText, msCaption, 0, BlnDialog7.Balloon.MessageBalloonIcon.IcoExclamation)
+        modCharacter.Bln.Message(msText, msCaption, BlnDialog7.Balloon.MessageBalloonButtons.OK, BlnDialog7.Balloon.MessageBalloonIcon.IcoExclamation)
 
     End Sub
 
