@@ -600,7 +600,7 @@ Friend Class frmFormBalloon
         If mbDrawFocus Then
             If marrCtlFocus(miCtrlConFoco - 1).Type = Balloon.ControlType.OptButton Then
                 iOptIdx = marrCtlFocus(miCtrlConFoco - 1).Index
-                e.Graphics.DrawRectangle(mPenFocusOBtn, malblOptButton(iOptIdx).Left - 1, malblOptButton(iOptIdx).top - 1, malblOptButton(iOptIdx).width + 1, malblOptButton(iOptIdx).Height + 1)
+                e.Graphics.DrawRectangle(mPenFocusOBtn, malblOptButton(iOptIdx).Left - MGN_OBTN_FOCUS, malblOptButton(iOptIdx).top - MGN_OBTN_FOCUS, malblOptButton(iOptIdx).width + MGN_OBTN_FOCUS, malblOptButton(iOptIdx).Height + MGN_OBTN_FOCUS)
             End If
         End If
     End Sub
@@ -800,7 +800,7 @@ Friend Class frmFormBalloon
         mbDrawFocus = False
         iOptIdx = CInt(sender.tag)
         ' Invalidates the label area grown by 1 pixel on each side, so the dotted frame is erased.
-        Me.Invalidate(New Rectangle(malblOptButton(iOptIdx).Left - 1, malblOptButton(iOptIdx).top - 1, malblOptButton(iOptIdx).width + 1 + 1, malblOptButton(iOptIdx).Height + 1 + 1))
+        Me.Invalidate(New Rectangle(malblOptButton(iOptIdx).Left - MGN_OBTN_FOCUS, malblOptButton(iOptIdx).top - MGN_OBTN_FOCUS, malblOptButton(iOptIdx).width + MGN_OBTN_FOCUS + 1, malblOptButton(iOptIdx).Height + MGN_OBTN_FOCUS + 1))
     End Sub
     Private Sub pctOptButtons_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim iOptIdx As Integer
@@ -808,7 +808,7 @@ Friend Class frmFormBalloon
         miCtrlConFoco = sender.TabIndex
         mbDrawFocus = True
         iOptIdx = CInt(sender.tag)
-        Me.Invalidate(New Rectangle(malblOptButton(iOptIdx).Left - 1, malblOptButton(iOptIdx).top - 1, malblOptButton(iOptIdx).width + 1 + 1, malblOptButton(iOptIdx).Height + 1 + 1))
+        Me.Invalidate(New Rectangle(malblOptButton(iOptIdx).Left - MGN_OBTN_FOCUS, malblOptButton(iOptIdx).top - MGN_OBTN_FOCUS, malblOptButton(iOptIdx).width + MGN_OBTN_FOCUS + 1, malblOptButton(iOptIdx).Height + MGN_OBTN_FOCUS + 1))
     End Sub
     Private Sub txtTextBox_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If miCtrlConFoco <> CInt(sender.TabIndex) Then

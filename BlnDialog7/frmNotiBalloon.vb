@@ -29,8 +29,8 @@ Private Sub frmNotiBalloon_Paint(ByVal eventSender As System.Object, ByVal event
                 'Si el control con el foco es un optbutton, debe pintarse un rectangulo para
                 'indicar que ese control esta con el foco
                 iLblIndex = .Index
-                eventArgs.Graphics.DrawRectangle(Me.mPenFocusOBtn, malblOptButton(iLblIndex).Left - 1, malblOptButton(iLblIndex).top - 1, _
-                                                 malblOptButton(iLblIndex).width + 1, malblOptButton(iLblIndex).Height + 1)
+                eventArgs.Graphics.DrawRectangle(Me.mPenFocusOBtn, malblOptButton(iLblIndex).Left - MGN_OBTN_FOCUS, malblOptButton(iLblIndex).top - MGN_OBTN_FOCUS, _
+                                                 malblOptButton(iLblIndex).width + MGN_OBTN_FOCUS, malblOptButton(iLblIndex).Height + MGN_OBTN_FOCUS)
             End If
         End With
     End If
@@ -377,8 +377,8 @@ Private Sub pctOptButtons_Leave(ByVal eventSender As System.Object, ByVal eventA
     index = eventSender.tag
     ' Left - 1 and width + 2 cover the frame drawn in the form Paint handler, which spans Left - 1
     ' to Left + width.
-    Me.Invalidate(New System.Drawing.Rectangle(CType(malblOptButton(index).Left - 1, Integer), CType(malblOptButton(index).top - 1, Integer), _
-                 CType(malblOptButton(index).width + 1 + 1, Integer), CType(malblOptButton(index).Height + 1 + 1, Integer)))
+    Me.Invalidate(New System.Drawing.Rectangle(CType(malblOptButton(index).Left - MGN_OBTN_FOCUS, Integer), CType(malblOptButton(index).top - MGN_OBTN_FOCUS, Integer), _
+                 CType(malblOptButton(index).width + MGN_OBTN_FOCUS + 1, Integer), CType(malblOptButton(index).Height + MGN_OBTN_FOCUS + 1, Integer)))
 
     Exit Sub
 
@@ -391,8 +391,8 @@ Private Sub pctOptButtons_Enter(ByVal eventSender As System.Object, ByVal eventA
     mbDrawFocus = True
     index = eventSender.tag
     'Es necesario el punto siguiente
-    Me.Invalidate(New System.Drawing.Rectangle(CType(malblOptButton(index).Left - 1, Integer), CType(malblOptButton(index).top - 1, Integer), _
-                 CType(malblOptButton(index).width + 1 + 1, Integer), CType(malblOptButton(index).Height + 1 + 1, Integer)))
+    Me.Invalidate(New System.Drawing.Rectangle(CType(malblOptButton(index).Left - MGN_OBTN_FOCUS, Integer), CType(malblOptButton(index).top - MGN_OBTN_FOCUS, Integer), _
+                 CType(malblOptButton(index).width + MGN_OBTN_FOCUS + 1, Integer), CType(malblOptButton(index).Height + MGN_OBTN_FOCUS + 1, Integer)))
 
     Exit Sub
 
